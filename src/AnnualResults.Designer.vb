@@ -45,6 +45,7 @@ Partial Class AnnualResults
         '
         'ReturnsDataGrid
         '
+        Me.ReturnsDataGrid.AllowUserToAddRows = False
         Me.ReturnsDataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.ReturnsDataGrid.Location = New System.Drawing.Point(46, 125)
         Me.ReturnsDataGrid.Name = "ReturnsDataGrid"

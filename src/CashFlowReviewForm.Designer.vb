@@ -106,6 +106,7 @@ Partial Class CashFlowReviewForm
         '
         'CashFlowGrid
         '
+        Me.CashFlowGrid.AllowUserToAddRows = False
         Me.CashFlowGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.CashFlowGrid.Location = New System.Drawing.Point(47, 254)
         Me.CashFlowGrid.Name = "CashFlowGrid"

@@ -51,6 +51,7 @@ Partial Class OutputForm
         '
         'KeyGrid
         '
+        Me.KeyGrid.AllowUserToAddRows = False
         Me.KeyGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.KeyGrid.Location = New System.Drawing.Point(48, 421)
         Me.KeyGrid.Name = "KeyGrid"
@@ -133,6 +134,7 @@ Partial Class OutputForm
         '
         'ResultsGrid
         '
+        Me.ResultsGrid.AllowUserToAddRows = False
         Me.ResultsGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.ResultsGrid.Location = New System.Drawing.Point(794, 291)
         Me.ResultsGrid.Name = "ResultsGrid"

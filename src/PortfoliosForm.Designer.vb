@@ -42,6 +42,7 @@ Partial Class PortfoliosForm
         '
         'ResultsGrid
         '
+        Me.ResultsGrid.AllowUserToAddRows = False
         Me.ResultsGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.ResultsGrid.Location = New System.Drawing.Point(50, 117)
         Me.ResultsGrid.Name = "ResultsGrid"

@@ -76,6 +76,7 @@ Partial Class StochasticOutputForm
         '
         'ResultsGrid
         '
+        Me.ResultsGrid.AllowUserToAddRows = False
         Me.ResultsGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.ResultsGrid.Location = New System.Drawing.Point(54, 288)
         Me.ResultsGrid.Name = "ResultsGrid"

@@ -70,6 +70,7 @@ Partial Class StochasticPortfolioResultsForm
         '
         'ReturnsDataGrid
         '
+        Me.ReturnsDataGrid.AllowUserToAddRows = False
         Me.ReturnsDataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.ReturnsDataGrid.Location = New System.Drawing.Point(37, 323)
         Me.ReturnsDataGrid.Name = "ReturnsDataGrid"

@@ -25,18 +25,12 @@ Public Class WelcomeForm
         GlobalVariables.MaxNumReturnYears = 0
         GlobalVariables.InputDataFile = ""
 
-        ' This is measured only once. Maximizing briefly reveals the usable screen size, which is
-        ' stored for sizing every grid and chart, and then the original size is restored.
+        ' This is measured only once. The usable screen size, the working area of the screen the
+        ' welcome form is on, is stored for sizing every grid and chart.
         If GlobalVariables.MaxFormHeight = 0 Then
             'Size welcome form and set up global variables accordingly
-            Dim FormWidth As Integer = Me.Size.Width
-            Dim FormHeight As Integer = Me.Size.Height
-
-            Me.WindowState = FormWindowState.Maximized
-            GlobalVariables.MaxFormWidth = Me.Size.Width
-            GlobalVariables.MaxFormHeight = Me.Size.Height
-            Me.WindowState = FormWindowState.Normal
-            Me.Size = New Size(FormWidth, FormHeight)
+            GlobalVariables.MaxFormWidth = Screen.FromControl(Me).WorkingArea.Width
+            GlobalVariables.MaxFormHeight = Screen.FromControl(Me).WorkingArea.Height
         End If
 
         ' User must find the appropriate input file 
@@ -533,13 +527,15 @@ Public Class WelcomeForm
                                         Else
                                             GlobalVariables.LifestyleTicker(BucketCount) = currentRow(1)
                                             GlobalVariables.LifestyleNames(BucketCount) = currentRow(2)
-                                            tempstring = CStr(0)
+                                            tempstring = CStr(Max(0, GlobalVariables.StartYear - GlobalVariables.BirthYear - GlobalVariables.YoungRetireAge))
                                             For k = 1 To GlobalVariables.NumYears
                                                 ' Years before the earliest retirement age need no
                                                 ' spending from savings. With a start of 2020, a
                                                 ' birth of 1960 and retirement at 65, years 1 to 5
                                                 ' (ages 60 to 64) get 0 and year 6 reads field 3.
-                                                ' tempstring counts the fields consumed so far.
+                                                ' tempstring counts the fields passed so far, from
+                                                ' the ages before STARTYEAR on, so each year reads
+                                                ' the field of its own age.
                                                 If k < GlobalVariables.YoungRetireAge + GlobalVariables.BirthYear - GlobalVariables.StartYear + 1 Then
                                                     GlobalVariables.IncomeFraction(BucketCount, k) = 0
                                                 Else
@@ -740,13 +736,15 @@ Public Class WelcomeForm
                                                 MsgBox("Row " & InputCounter & " in the data input file (keyword=" & FirstWord & ") has too few fields. ")
                                                 InputError = True
                                             Else
-                                                FieldIndex = 8
+                                                FieldIndex = 8 + Max(0, GlobalVariables.StartYear - GlobalVariables.BirthYear - GlobalVariables.PensionEarliest(PensionCount))
                                                 LastRatio = 1
                                                 For k = 1 To GlobalVariables.NumYears
                                                     ' m is the age reached in year k. Ages before the
                                                     ' earliest age get ratio 0, ages past the fixed age
                                                     ' repeat the last ratio read, and ages in between
-                                                    ' consume the next field.
+                                                    ' consume the next field. FieldIndex starts past
+                                                    ' the ratios of ages before STARTYEAR, so each age
+                                                    ' reads its own field.
                                                     m = k + GlobalVariables.StartYear - GlobalVariables.BirthYear - 1
                                                     If m < GlobalVariables.PensionEarliest(PensionCount) Then
                                                         GlobalVariables.PensionRatios(PensionCount, k) = 0
@@ -946,6 +944,7 @@ Public Class WelcomeForm
                                                     GlobalVariables.MaxNumInvestments = GlobalVariables.PortfolioNumInvestments(m)
                                                     ReDim GlobalVariables.InvestmentName(GlobalVariables.NumPortfolios, GlobalVariables.MaxNumInvestments)
                                                     ReDim GlobalVariables.InvestmentMixPercent(GlobalVariables.NumPortfolios, GlobalVariables.MaxNumInvestments)
+                                                    ReDim GlobalVariables.InvestmentReturns(GlobalVariables.NumPortfolios, GlobalVariables.MaxNumInvestments, GlobalVariables.MaxNumReturnYears)
                                                 End If
                                             Else
                                                 MsgBox("Value 3 (" & currentRow(2) & ") in RETURNYEARS row " & InputCounter & " is not numeric.")
