@@ -76,7 +76,9 @@ Public Class CashFlowReviewForm
                     ' Rate projected i years ahead, e.g. 1.25 with a 0.02 yearly change over 2
                     ' years gives 1.25 / 1.0404, about 1.2015.
                     ConversionRetirement(j) = ConversionRate(j) / (1 + ExpectedRateChange(j)) ^ i
-                    If Year < RetireYear Then ContributionSum = ContributionSum + (PortfolioExContribution(j) + PortfolioShContribution(j) + PortfolioTaxContribution(j)) * PortfolioContrRatio(j, i) / ConversionRetirement(j)
+                Next j
+                For j As Integer = 1 To NumPortfolios
+                    If Year < RetireYear Then ContributionSum = ContributionSum + (PortfolioExContribution(j) + PortfolioShContribution(j) + PortfolioTaxContribution(j)) * PortfolioContrRatio(j, i) / ConversionRetirement(PortfolioCurrencies(j))
                 Next j
                 .Rows(i - 1).Cells(2).Value = Format(ContributionSum, "0,000")
 

@@ -5,6 +5,7 @@ Public Class StochasticInputReviewForm
 
     Private Sub ReturnsTableButton_Click(sender As Object, e As EventArgs) Handles ReturnsTableButton.Click
         'load combo box on results form with portfolios.  Selecting from this combobox will update results
+        StochasticPortfolioResultsForm.PortfolioBox.Items.Clear()
         For i As Integer = 1 To NumPortfolios
             StochasticPortfolioResultsForm.PortfolioBox.Items.Add(PortfolioName(i))
         Next
@@ -91,6 +92,7 @@ Public Class StochasticInputReviewForm
         Dim retirementConversion(GlobalVariables.NumCurrencies), yearInflationAdj, Amt As Double
 
         'load combo box on CashFlow Form with Lifestyle Names.
+        CashFlowReviewForm.LifestyleChoice.Items.Clear()
         For i As Integer = 1 To NumLifestyles
             CashFlowReviewForm.LifestyleChoice.Items.Add(LifestyleNames(i))
         Next
@@ -98,6 +100,7 @@ Public Class StochasticInputReviewForm
         CashFlowReviewForm.LifestyleChoice.SelectedIndex = 0
 
         'load combo box on CashFlow Form with retirement Ages.
+        CashFlowReviewForm.RetirementAge.Items.Clear()
         For i As Integer = YoungRetireAge To OldRetireAge
             CashFlowReviewForm.RetirementAge.Items.Add(i)
         Next
@@ -164,9 +167,12 @@ Public Class StochasticInputReviewForm
                     ' The rate is compounded by the expected change over k years. For example, a
                     ' rate of 1.0 with a 0.02 change at k = 2 gives 1 / 1.0404 ≈ 0.961.
                     retirementConversion(j) = ConversionRate(j) / (1.0# + ExpectedRateChange(j)) ^ k
-                    ' Contributions stop once the earliest retirement age is reached.
+                Next
+                For j = 1 To NumPortfolios
+                    ' Contributions stop once the earliest retirement age is reached. Each
+                    ' portfolio's are converted at the rate of its own currency.
                     If m < YoungRetireAge Then contributions = contributions + (PortfolioExContribution(j) + PortfolioShContribution(j) + PortfolioTaxContribution(j)) * _
-                            PortfolioContrRatio(j, k) / retirementConversion(j)
+                            PortfolioContrRatio(j, k) / retirementConversion(PortfolioCurrencies(j))
                 Next
                 .Rows(k - 1).Cells(2).Value = Format(contributions, "0,000")
 
