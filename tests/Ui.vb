@@ -54,23 +54,30 @@ Public Module Ui
     End Function
 
     ''' <summary>
-    ''' Clicks the button as a user does and answers each dialog it raises in turn: a path answers
-    ''' the open-file dialog, any other word is the button to press. A dialog beyond those answers
-    ''' is dismissed. Returns the text of every MsgBox met.
+    ''' Does what the user does and answers each dialog it raises in turn: a path answers the
+    ''' open-file dialog, any other word is the button to press. A dialog beyond those answers is
+    ''' dismissed. Returns the text of every MsgBox met.
     ''' </summary>
-    Public Function Click(target As Button, ParamArray answers As String()) As List(Of String)
+    Public Function Answer(act As Action, ParamArray answers As String()) As List(Of String)
         Messages = New List(Of String)()
         Pending.Clear()
         Array.ForEach(answers, AddressOf Pending.Enqueue)
         Using ticker As New Windows.Forms.Timer With {.Interval = 50}
             AddHandler ticker.Tick, AddressOf AnswerDialog
             ticker.Start()
-            target.FindForm().Show()
-            target.PerformClick()
+            act()
         End Using
         Application.DoEvents()
         Assert.Empty(Pending)
         Return Messages
+    End Function
+
+    ''' <summary>Clicks the button as a user does, answering the dialogs it raises.</summary>
+    Public Function Click(target As Button, ParamArray answers As String()) As List(Of String)
+        Return Answer(Sub()
+                          target.FindForm().Show()
+                          target.PerformClick()
+                      End Sub, answers)
     End Function
 
     ''' <summary>Reads an input file through Browse..., as a user picks it.</summary>
