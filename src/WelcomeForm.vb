@@ -1442,15 +1442,18 @@ Public Class WelcomeForm
 
             Drop = MsgBox(DropMsg, MsgBoxStyle.YesNo, "Drop Unused Funds?")
             If Drop = vbYes Then
-                For i = 1 To GlobalVariables.nFundstoDrop
+                For i = GlobalVariables.nFundstoDrop To 1 Step -1
                     ' Removal copies the current last fund into the dropped slot and shrinks
-                    ' NumFunds. Fund order is not kept and indexes change.
+                    ' NumFunds. Fund order is not kept and indexes change. ListtoDrop is
+                    ' ascending and is walked from its end, so the last fund is never one still
+                    ' to be dropped.
                     GlobalVariables.FundTicker(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundTicker(GlobalVariables.NumFunds)
                     GlobalVariables.FundName(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundName(GlobalVariables.NumFunds)
                     GlobalVariables.FundLimit(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundLimit(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundPercent(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundPercent(GlobalVariables.NumFunds)
                     GlobalVariables.FundPrint(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundPrint(GlobalVariables.NumFunds)
                     GlobalVariables.FundEverUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundEverUsed(GlobalVariables.NumFunds)
+                    GlobalVariables.FundRecentlyUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundRecentlyUsed(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundReturns(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundReturns(GlobalVariables.NumFunds)
                     For j = 1 To GlobalVariables.NumYears
                         GlobalVariables.FundReturns(GlobalVariables.ListtoDrop(i), j) = GlobalVariables.FundReturns(GlobalVariables.NumFunds, j)
@@ -1497,13 +1500,14 @@ Public Class WelcomeForm
 
             Drop = MsgBox(DropMsg, MsgBoxStyle.YesNo, "Drop Unused Funds?")
             If Drop = vbYes Then
-                For i = 1 To GlobalVariables.nFundstoDrop
+                For i = GlobalVariables.nFundstoDrop To 1 Step -1
                     GlobalVariables.FundTicker(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundTicker(GlobalVariables.NumFunds)
                     GlobalVariables.FundName(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundName(GlobalVariables.NumFunds)
                     GlobalVariables.FundLimit(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundLimit(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundPercent(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundPercent(GlobalVariables.NumFunds)
                     GlobalVariables.FundPrint(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundPrint(GlobalVariables.NumFunds)
                     GlobalVariables.FundEverUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundEverUsed(GlobalVariables.NumFunds)
+                    GlobalVariables.FundRecentlyUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundRecentlyUsed(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundReturns(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundReturns(GlobalVariables.NumFunds)
                     For j = 1 To GlobalVariables.NumYears
                         GlobalVariables.FundReturns(GlobalVariables.ListtoDrop(i), j) = GlobalVariables.FundReturns(GlobalVariables.NumFunds, j)
@@ -1565,13 +1569,14 @@ Public Class WelcomeForm
 
             Drop = MsgBox(DropMsg, MsgBoxStyle.YesNo, "Drop Low Return Funds?")
             If Drop = vbYes Then
-                For i = 1 To GlobalVariables.nFundstoDrop
+                For i = GlobalVariables.nFundstoDrop To 1 Step -1
                     GlobalVariables.FundTicker(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundTicker(GlobalVariables.NumFunds)
                     GlobalVariables.FundName(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundName(GlobalVariables.NumFunds)
                     GlobalVariables.FundLimit(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundLimit(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundPercent(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundPercent(GlobalVariables.NumFunds)
                     GlobalVariables.FundPrint(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundPrint(GlobalVariables.NumFunds)
                     GlobalVariables.FundEverUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundEverUsed(GlobalVariables.NumFunds)
+                    GlobalVariables.FundRecentlyUsed(GlobalVariables.ListtoDrop(i)) = GlobalVariables.FundRecentlyUsed(GlobalVariables.NumFunds)
                     GlobalVariables.MaxFundReturns(GlobalVariables.ListtoDrop(i)) = GlobalVariables.MaxFundReturns(GlobalVariables.NumFunds)
                     For j = 1 To GlobalVariables.NumYears
                         GlobalVariables.FundReturns(GlobalVariables.ListtoDrop(i), j) = GlobalVariables.FundReturns(GlobalVariables.NumFunds, j)

@@ -124,6 +124,28 @@ Public Class CalculateTests
                End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("DropNeverUsed")>
+    <InlineData("DropUnusedLastTime")>
+    <InlineData("DropLowReturn")>
+    Public Sub DropOffersDropSeveralFundsIncludingTheLast(drop As String)
+        ' A fifth fund, the stock index less 10% a year, is on no frontier row, like INTL.
+        Dim file = Path.Combine(Path.GetTempPath(), "five-funds.csv")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(DataFile("mixture.csv")).Replace("NUMFUNDS,4", "NUMFUNDS,5") &
+                             "FUND,JUNK,Stock Index less 10%,100,0.07,-0.09,0.06,0.23,0.03,-0.10,0.03,0.11,-0.15,0.21")
+        Ui.Run(Sub()
+                   Browse(file)
+                   Click(Forms.WelcomeForm.CalculateButton)
+                   GoAheadwithRun = False
+                   Assert.Contains(": INTL, JUNK. Would you consider dropping them", Assert.Single(Answer(Sub() CallByName(Forms.WelcomeForm, drop, CallType.Method), "Yes")))
+                   ' Both go, and CASH, the last fund kept, takes INTL's place.
+                   Assert.Equal({"STK", "CASH", "BND"}, FundTicker.Skip(1).Take(NumFunds))
+                   Assert.Equal(0.021, FundReturns(2, 10))
+                   ' Should the recount still be refused, no fund kept is offered as unused.
+                   Assert.Empty(Answer(AddressOf Forms.WelcomeForm.DropUnusedLastTime))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub StochasticSavingGivesChanceByRetirementAge()
         Ui.Run(Sub()
