@@ -1049,14 +1049,17 @@ Public Class WelcomeForm
 
     ''' <summary>
     ''' Rejects blank or whitespace input. Accepts a plain number, or a single fraction such as 3/4
-    ''' where both sides are numeric.
+    ''' where both sides are numeric. A fraction is replaced by its value, 0.75, so the CDbl or
+    ''' CInt that follows can read it.
     ''' </summary>
-    Private Function IsInputNumeric(ByVal input As String) As Boolean
+    Private Function IsInputNumeric(ByRef input As String) As Boolean
         If String.IsNullOrWhiteSpace(input) Then Return False
         If IsNumeric(input) Then Return True
         Dim parts = input.Split("/"c)
         If parts.Length <> 2 Then Return False
-        Return IsNumeric(parts(0)) AndAlso IsNumeric(parts(1))
+        If Not (IsNumeric(parts(0)) AndAlso IsNumeric(parts(1))) Then Return False
+        input = CStr(CDbl(parts(0)) / CDbl(parts(1)))
+        Return True
     End Function
 
     ''' <summary>

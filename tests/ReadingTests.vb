@@ -55,6 +55,16 @@ Public Class ReadingTests
     End Sub
 
     <Fact>
+    Public Sub FractionIsReadAsItsValue()
+        Dim file = Path.Combine(Path.GetTempPath(), "fraction.csv")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(DataFile("mixture.csv")).Replace("US Bond Index,100,0.06,", "US Bond Index,100,3/50,"))
+        Ui.Run(Sub()
+                   Assert.Empty(Browse(file))
+                   Assert.Equal(0.06, FundReturns(3, 1))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub UnknownKeywordOnlyWarns()
         Dim file = Path.Combine(Path.GetTempPath(), "unknown-keyword.csv")
         IO.File.WriteAllText(file, IO.File.ReadAllText(DataFile("mixture.csv")).Replace("NUMFUNDS", "COLOR,blue" & NL & "NUMFUNDS"))
