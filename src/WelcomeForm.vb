@@ -2629,8 +2629,8 @@ Public Class WelcomeForm
             For i = 1 To GlobalVariables.NumPortfolios
                 ' ConverttoTargYear is the age reached in year j: a start of 2020 and a birth of
                 ' 1960 give age 60 in year 1. Contributions run while that age is below
-                ' YoungRetireAge and scale with that year's CONTRIBUTION ratio.
-                If ConverttoTargYear < GlobalVariables.YoungRetireAge Then
+                ' RetirementAge and scale with that year's CONTRIBUTION ratio.
+                If ConverttoTargYear < RetirementAge Then
                     GlobalVariables.YearlyContributions(i, j) = (GlobalVariables.PortfolioExContribution(i) + GlobalVariables.PortfolioShContribution(i) + GlobalVariables.PortfolioTaxContribution(i)) * GlobalVariables.PortfolioContrRatio(i, j)
                 Else
                     GlobalVariables.YearlyContributions(i, j) = 0
@@ -2712,9 +2712,11 @@ Public Class WelcomeForm
             PortfolioStartValue(i) = GlobalVariables.PortfolioStartValExempt(i) + GlobalVariables.PortfolioStartValShelter(i) + GlobalVariables.PortfolioStartValTaxable(i)
             ' ExemptPortfolios holds the sheltered share and TaxablePortfolios the taxable share
             ' of each portfolio's starting value. They drive the tax gross-up on withdrawals and
-            ' the tax drag on returns.
-            ExemptPortfolios(i) = GlobalVariables.PortfolioStartValShelter(i) / PortfolioStartValue(i)
-            TaxablePortfolios(i) = GlobalVariables.PortfolioStartValTaxable(i) / PortfolioStartValue(i)
+            ' the tax drag on returns. A portfolio that starts empty keeps shares of 0.
+            If PortfolioStartValue(i) > 0 Then
+                ExemptPortfolios(i) = GlobalVariables.PortfolioStartValShelter(i) / PortfolioStartValue(i)
+                TaxablePortfolios(i) = GlobalVariables.PortfolioStartValTaxable(i) / PortfolioStartValue(i)
+            End If
             TotalStartValues = TotalStartValues + PortfolioStartValue(i) / GlobalVariables.ConversionRate(GlobalVariables.PortfolioCurrencies(i))
         Next i
 

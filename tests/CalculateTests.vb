@@ -169,6 +169,17 @@ Public Class CalculateTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub LaterRetirementKeepsContributingBesideAnEmptyPortfolio()
+        Ui.Run(Sub()
+                   Browse(DataFile("later-retirement.csv"))
+                   Click(Forms.WelcomeForm.CalculateButton)
+                   ' Retiring at 61 runs out, whatever the empty portfolio holds; retiring at 62 also
+                   ' gets age 61's contribution and lasts.
+                   Assert.Equal({"100.0%", "0.0%"}, {0, 1}.Select(Function(r) CStr(Forms.StochasticOutputForm.ResultsGrid.Rows(r).Cells(2).Value)))
+               End Sub)
+    End Sub
+
     ''' <summary>A row per age, a column and a chart line per lifestyle; once a lifestyle's chance reaches the settled value, later ages keep it.</summary>
     Private Shared Sub CheckProbabilities(form As StochasticOutputForm, ageColumn As String, firstAge As Integer, lastAge As Integer, settled As Double)
         Dim grid = form.ResultsGrid
