@@ -13,14 +13,15 @@ Public Class WelcomeForm
     ''' </summary>
     Private Sub finddatafile_click(sender As Object, e As EventArgs) Handles FindDataFile.Click
         ' The file's SOFTWAREVERSION must equal this value. Sizes are reset so a second file
-        ' starts empty. MaxNumInvestments and MaxNumReturnYears must start at 0 for RETURNYEARS to
-        ' size its arrays.
+        ' starts empty, and LifeStage so ENDAGE or ENDAGES can imply it again. MaxNumInvestments
+        ' and MaxNumReturnYears must start at 0 for RETURNYEARS to size its arrays.
         GlobalVariables.SoftwareVersion = 2
         GlobalVariables.NumFunds = 0
         GlobalVariables.NumYears = 0
         GlobalVariables.StartYear = 0
         GlobalVariables.BirthYear = 0
         GlobalVariables.EndAge = 0
+        GlobalVariables.LifeStage = Nothing
         GlobalVariables.MaxNumInvestments = 0
         GlobalVariables.MaxNumReturnYears = 0
         GlobalVariables.InputDataFile = ""
@@ -843,36 +844,41 @@ Public Class WelcomeForm
                                         ' RETURNYEARS and INVESTMENT, so all CURRENTPORTFOLIO rows
                                         ' must come before any of those.
                                         portcount = portcount + 1
-                                        GlobalVariables.PortfolioName(portcount) = currentRow(1)
-                                        m = 0
-                                        For j = 1 To GlobalVariables.NumCurrencies
-                                            If currentRow(2) = GlobalVariables.CurrencySymbol(j) Then m = j
-                                        Next
-                                        If m = 0 Then
-                                            MsgBox("Currency " & currentRow(2) & " in CURRENTPORTFOLIO row " & InputCounter & " is not one of the predefined currencies.")
+                                        If portcount > GlobalVariables.NumPortfolios Then
+                                            MsgBox("More CURRENTPORTFOLIO rows encountered than the number of portfolios specified (" & GlobalVariables.NumPortfolios & ").")
                                             InputError = True
                                         Else
-                                            GlobalVariables.PortfolioCurrencies(portcount) = m
-                                            If IsInputNumeric(currentRow(3)) Then
-                                                GlobalVariables.PortfolioStartValExempt(portcount) = CDbl(currentRow(3))
-                                            Else
-                                                MsgBox("Value 4 (" & currentRow(3) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
-
+                                            GlobalVariables.PortfolioName(portcount) = currentRow(1)
+                                            m = 0
+                                            For j = 1 To GlobalVariables.NumCurrencies
+                                                If currentRow(2) = GlobalVariables.CurrencySymbol(j) Then m = j
+                                            Next
+                                            If m = 0 Then
+                                                MsgBox("Currency " & currentRow(2) & " in CURRENTPORTFOLIO row " & InputCounter & " is not one of the predefined currencies.")
                                                 InputError = True
-                                            End If
-                                            If IsInputNumeric(currentRow(4)) Then
-                                                GlobalVariables.PortfolioStartValShelter(portcount) = CDbl(currentRow(4))
                                             Else
-                                                MsgBox("Value 5(" & currentRow(4) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
+                                                GlobalVariables.PortfolioCurrencies(portcount) = m
+                                                If IsInputNumeric(currentRow(3)) Then
+                                                    GlobalVariables.PortfolioStartValExempt(portcount) = CDbl(currentRow(3))
+                                                Else
+                                                    MsgBox("Value 4 (" & currentRow(3) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
 
-                                                InputError = True
-                                            End If
-                                            If IsInputNumeric(currentRow(5)) Then
-                                                GlobalVariables.PortfolioStartValTaxable(portcount) = CDbl(currentRow(5))
-                                            Else
-                                                MsgBox("Value 6 (" & currentRow(5) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
+                                                    InputError = True
+                                                End If
+                                                If IsInputNumeric(currentRow(4)) Then
+                                                    GlobalVariables.PortfolioStartValShelter(portcount) = CDbl(currentRow(4))
+                                                Else
+                                                    MsgBox("Value 5(" & currentRow(4) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
 
-                                                InputError = True
+                                                    InputError = True
+                                                End If
+                                                If IsInputNumeric(currentRow(5)) Then
+                                                    GlobalVariables.PortfolioStartValTaxable(portcount) = CDbl(currentRow(5))
+                                                Else
+                                                    MsgBox("Value 6 (" & currentRow(5) & ") in CURRENTPORTFOLIO row " & InputCounter & " is not numeric.")
+
+                                                    InputError = True
+                                                End If
                                             End If
                                         End If
                                     End If
@@ -975,7 +981,7 @@ Public Class WelcomeForm
                                         End If
                                     End If
                                 Case "INVESTMENT"
-                                    If currentRow.Length < 3 Then
+                                    If currentRow.Length < 4 Then
                                         MsgBox("Row " & InputCounter & " in the data input file (keyword=" & FirstWord & ") has too few fields. ")
                                         InputError = True
                                     Else
@@ -992,7 +998,12 @@ Public Class WelcomeForm
                                             ' The mix value multiplies yearly returns directly in
                                             ' EvaluatePortfolios, so it is a fraction of the
                                             ' portfolio rather than a percent.
-                                            GlobalVariables.InvestmentMixPercent(m, ArrayPortPointer(m)) = CDbl(currentRow(3))
+                                            If IsInputNumeric(currentRow(3)) Then
+                                                GlobalVariables.InvestmentMixPercent(m, ArrayPortPointer(m)) = CDbl(currentRow(3))
+                                            Else
+                                                MsgBox("Value 4 (" & currentRow(3) & ") in INVESTMENT row " & InputCounter & " is not numeric.")
+                                                InputError = True
+                                            End If
                                             If currentRow.Length < 4 + GlobalVariables.NumReturnYears(m) Then
                                                 MsgBox("Row " & InputCounter & " in the data input file (keyword=" & FirstWord & ") has too few fields. ")
                                                 InputError = True

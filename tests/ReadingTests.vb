@@ -43,9 +43,10 @@ Public Class ReadingTests
     <InlineData("FILETYPE,IADATA", "FILETYPE,OTHER", "The input file is supposed to be FILETYPE = IADATA.")>
     <InlineData("SOFTWAREVERSION,2", "SOFTWAREVERSION,3", "The Control input file is intended for use with version 3 but the software is version 2")>
     <InlineData("STEPSIZEMAX,20", "STEPSIZEMAX,30", "Allowable values for STEPSIZEMAX are 1, 2, 4, 5, 10, 20, 25, 50, and 100. Value encountered was 30")>
-    Public Sub BadFileIsRejected(good As String, bad As String, message As String)
+    <InlineData("Stock Index,0.6,", "Stock Index,x,", "Value 4 (x) in INVESTMENT row 33 is not numeric.", "saving.csv")>
+    Public Sub BadFileIsRejected(good As String, bad As String, message As String, Optional example As String = "mixture.csv")
         Dim file = Path.Combine(Path.GetTempPath(), "bad-input.csv")
-        IO.File.WriteAllText(file, IO.File.ReadAllText(DataFile("mixture.csv")).Replace(good, bad))
+        IO.File.WriteAllText(file, IO.File.ReadAllText(DataFile(example)).Replace(good, bad))
         Ui.Run(Sub()
                    Dim welcome = Forms.WelcomeForm
                    Assert.Equal({message}, Browse(file, "OK"))
