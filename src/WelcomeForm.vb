@@ -1620,10 +1620,11 @@ Public Class WelcomeForm
         Dim Drop As String
 
         ProgressForm.Label1.Text = "Processing fund combination options"
+        ' The progress form moves down 300 pixels only when it is first shown, so later counts
+        ' and passes do not keep pushing it lower.
+        Dim FirstShown As Boolean = Not ProgressForm.IsHandleCreated
         ProgressForm.Show()
-        ' The progress form moves down 300 pixels only on the first pass, so later passes do not
-        ' keep pushing it lower.
-        If GlobalVariables.StepCounter = 1 Then ProgressForm.Location = New Point(ProgressForm.Location.X, ProgressForm.Location.Y + 300)
+        If FirstShown Then ProgressForm.Location = New Point(ProgressForm.Location.X, ProgressForm.Location.Y + 300)
         UpdateProgress(0)
 
         GlobalVariables.StartTime = Date.Now.ToOADate
@@ -1859,10 +1860,11 @@ Public Class WelcomeForm
         If TempDev < 0 Then TempDev = 0
         If TempReturn >= 0 Then
             ' Each return goes into a 0.1% bin, rounded to the nearest: 6.27% gives Int(63.2) =
-            ' 63. A bin keeps only the mix with the lowest deviation seen so far, so a later mix
-            ' in the same bin replaces it only if strictly less volatile. Negative returns are
-            ' never recorded. The 500 bins cover returns up to about 50%.
-            Dim TempDevIndex As Integer = Int((TempReturn + 0.05) * 10)
+            ' 63. Returns below 0.05% share bin 1. A bin keeps only the mix with the lowest
+            ' deviation seen so far, so a later mix in the same bin replaces it only if strictly
+            ' less volatile. Negative returns are never recorded. The 500 bins cover returns up to
+            ' about 50%.
+            Dim TempDevIndex As Integer = Max(1, Int((TempReturn + 0.05) * 10))
             If TempDev < GlobalVariables.StdDevArray(TempDevIndex) Then
                 i = 0
                 Do While i < GlobalVariables.NumFunds
