@@ -155,7 +155,7 @@ Public Class OutputForm
 
                         ' Only mixes below the 1E6 roof that set a new minimum deviation are
                         ' written. Mixes that are off the grid or dominated get no row.
-                        If (10 ^ 6 > StdDevArray(c)) And (StdDevArray(c) < StdDevMin(c)) Then
+                        If (sngMillions > StdDevArray(c)) And (StdDevArray(c) < StdDevMin(c)) Then
                             'Print Return and SD
                             OutputLine = Math.Round(ReturnArray(c), 2) & "," & Math.Round(StdDevArray(c), 2)
                             ' The percentages here must keep the header's order and filter, one

@@ -1271,13 +1271,13 @@ Public Class WelcomeForm
 
         'Set up the initial arrays for returns and standard deviation
         j = 0
-        ' Bins are reset on every pass. 1e9 marks a bin with no mix yet, and later code treats
-        ' anything at or above 1e6 as empty.
+        ' Bins are reset on every pass. sngBillions marks a bin with no mix yet, and later code
+        ' treats anything at or above sngMillions as empty.
         Do While j < 500
             j = j + 1
             GlobalVariables.ReturnArray(j) = 0.0
-            GlobalVariables.StdDevArray(j) = 1000000000.0
-            GlobalVariables.StdDevMin(j) = 1000000000.0
+            GlobalVariables.StdDevArray(j) = GlobalVariables.sngBillions
+            GlobalVariables.StdDevMin(j) = GlobalVariables.sngBillions
         Loop
 
         'Shows up the Count Optimize Results pop-up which tells how many mix combinations there are and how long it will take,
@@ -1721,7 +1721,7 @@ Public Class WelcomeForm
                         ' One billion stops the Do While at every recursion level. It is also
                         ' above the 500 million ceiling in CountOptCaller, so the run is refused
                         ' there.
-                        GlobalVariables.GintTotalOpts = 1000000000 'Stop the counting
+                        GlobalVariables.GintTotalOpts = GlobalVariables.sngBillions 'Stop the counting
                     Else
                         GlobalVariables.GintHugeOpts = GlobalVariables.GintHugeOpts + 100000000
                     End If
@@ -1731,7 +1731,7 @@ Public Class WelcomeForm
             End If
 
             'Count up to one billion options. After that it's hopeless anyway.
-            Do While AreWeThere And GlobalVariables.GintTotalOpts < 1000000000.0F
+            Do While AreWeThere And GlobalVariables.GintTotalOpts < GlobalVariables.sngBillions
                 If GlobalVariables.GintPercent(GlobalVariables.FundPtrs(intThisFund)) = 0 Then
                     AreWeThere = False
                 End If
@@ -1964,7 +1964,7 @@ Public Class WelcomeForm
         ' 62 with deviations 8.0, 7.5 and 9.0. Bins 61 and 62 are kept and bin 60 is dropped,
         ' because bin 61 earns more with less deviation.
         GlobalVariables.StdDevMin(500) = CSng(GlobalVariables.StdDevArray(500))
-        If GlobalVariables.StdDevArray(500) < 1000000 Then j = j + 1
+        If GlobalVariables.StdDevArray(500) < GlobalVariables.sngMillions Then j = j + 1
         For IColumn = 500 To 2 Step -1
             m = IColumn - 1
             GlobalVariables.StdDevMin(m) = GlobalVariables.StdDevMin(IColumn)
@@ -1972,7 +1972,7 @@ Public Class WelcomeForm
             ' StdDevMin(IColumn) was filled on the previous, higher iteration, so this test
             ' compares the bin only against bins with higher returns. Only bins passing it set the
             ' usage flags and the per-fund maxima used by the next pass and by the drop offers.
-            If GlobalVariables.StdDevArray(IColumn) < 1000000 And GlobalVariables.StdDevArray(IColumn) < GlobalVariables.StdDevMin(IColumn) Then
+            If GlobalVariables.StdDevArray(IColumn) < GlobalVariables.sngMillions And GlobalVariables.StdDevArray(IColumn) < GlobalVariables.StdDevMin(IColumn) Then
                 j = j + 1
                 i = 0
                 Do While i < GlobalVariables.NumFunds
@@ -2049,7 +2049,7 @@ Public Class WelcomeForm
             GlobalVariables.NumResultsPtrs = 0
             Do While IColumn < 500
                 IColumn = IColumn + 1
-                If GlobalVariables.StdDevArray(IColumn) < 1000000 And GlobalVariables.StdDevArray(IColumn) < GlobalVariables.StdDevMin(IColumn) Then
+                If GlobalVariables.StdDevArray(IColumn) < GlobalVariables.sngMillions And GlobalVariables.StdDevArray(IColumn) < GlobalVariables.StdDevMin(IColumn) Then
                     GlobalVariables.NumResultsPtrs = GlobalVariables.NumResultsPtrs + 1
                     GlobalVariables.ResultsGridPtrs(GlobalVariables.NumResultsPtrs) = IColumn
                     .Rows(j).Height = ResultsYPosition
