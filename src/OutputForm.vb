@@ -46,7 +46,7 @@ Public Class OutputForm
         ' Cancel is the default button, so pressing Enter on the prompt won't overwrite the file.
         MsgStyle = vbOKCancel + vbDefaultButton2
 
-        Dim i, j, k, l, m As Integer
+        Dim i, j, k As Integer
 
         'Check if the file name and output path are set.
         If "" = OutPath Or "" = OutFile Then
@@ -101,9 +101,6 @@ Public Class OutputForm
             ' FileOK is False only after a Cancel or a locked file. A new file goes straight
             ' through.
             If True = FileOK Then   'Ok? - Go Ahead
-
-                'Don't want to write blank entries for close/not on grid funds, so keep a pointer of how many to write
-                Dim EntriesToWrite As Integer
 
                 'Declare the output file as a stream writer
                 Using OutputWriter As New System.IO.StreamWriter(OutputFilePathAndName)

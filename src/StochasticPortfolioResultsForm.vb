@@ -12,7 +12,7 @@ Public Class StochasticPortfolioResultsForm
         ' Until StochasticReturnsInitiated is set, selection changes leave the grid and boxes
         ' untouched.
         If StochasticReturnsInitiated Then
-            Dim iPortfolio, i, j, k, l, NumIter As Integer
+            Dim iPortfolio, k, l As Integer
             Dim x As Double
             Dim ColWidth, RowHeight, FormWidth, FormHeight As Integer
             ' The module arrays are 1-based while SelectedIndex is 0-based. With no selection,

@@ -64,7 +64,7 @@ Public Class WelcomeForm
             ' Counts INVESTMENT rows per current portfolio. It is sized for portfolio numbers 1 to
             ' 50.
             Dim ArrayPortPointer(50) As Integer
-            Dim tempstring As String
+            Dim FieldsPassed As Integer
 
             GlobalVariables.GlobalError = False
 
@@ -453,7 +453,7 @@ Public Class WelcomeForm
                                             If IsInputNumeric(currentRow(3)) Then
                                                 GlobalVariables.FundLimit(fundcount) = CInt(currentRow(3))
                                             Else
-                                                MsgBox("Value " & 4 & " (" & currentRow(3) & ") in FUND row " & InputCounter & " is not numeric.")
+                                                MsgBox("Value 4 (" & currentRow(3) & ") in FUND row " & InputCounter & " is not numeric.")
                                                 InputError = True
                                             End If
                                             For k = 1 To GlobalVariables.NumYears
@@ -528,23 +528,23 @@ Public Class WelcomeForm
                                         Else
                                             GlobalVariables.LifestyleTicker(BucketCount) = currentRow(1)
                                             GlobalVariables.LifestyleNames(BucketCount) = currentRow(2)
-                                            tempstring = CStr(Max(0, GlobalVariables.StartYear - GlobalVariables.BirthYear - GlobalVariables.YoungRetireAge))
+                                            FieldsPassed = Max(0, GlobalVariables.StartYear - GlobalVariables.BirthYear - GlobalVariables.YoungRetireAge)
                                             For k = 1 To GlobalVariables.NumYears
                                                 ' Years before the earliest retirement age need no
                                                 ' spending from savings. With a start of 2020, a
                                                 ' birth of 1960 and retirement at 65, years 1 to 5
                                                 ' (ages 60 to 64) get 0 and year 6 reads field 3.
-                                                ' tempstring counts the fields passed so far, from
+                                                ' FieldsPassed counts the fields passed so far, from
                                                 ' the ages before STARTYEAR on, so each year reads
                                                 ' the field of its own age.
                                                 If k < GlobalVariables.YoungRetireAge + GlobalVariables.BirthYear - GlobalVariables.StartYear + 1 Then
                                                     GlobalVariables.IncomeFraction(BucketCount, k) = 0
                                                 Else
-                                                    tempstring = CStr(CDbl(tempstring) + 1)
-                                                    If IsInputNumeric(currentRow(CInt(2 + CDbl(tempstring)))) Then
-                                                        GlobalVariables.IncomeFraction(BucketCount, k) = CDbl(currentRow(CInt(2 + CDbl(tempstring))))
+                                                    FieldsPassed = FieldsPassed + 1
+                                                    If IsInputNumeric(currentRow(2 + FieldsPassed)) Then
+                                                        GlobalVariables.IncomeFraction(BucketCount, k) = CDbl(currentRow(2 + FieldsPassed))
                                                     Else
-                                                        MsgBox("Value " & 3 + CDbl(tempstring) & " (" & currentRow(CInt(2 + CDbl(tempstring))) & ") in LIFESTYLE row " & InputCounter & " is not numeric.")
+                                                        MsgBox("Value " & 3 + FieldsPassed & " (" & currentRow(2 + FieldsPassed) & ") in LIFESTYLE row " & InputCounter & " is not numeric.")
                                                         InputError = True
                                                     End If
                                                 End If
@@ -898,21 +898,21 @@ Public Class WelcomeForm
                                             If IsInputNumeric(currentRow(2)) Then
                                                 GlobalVariables.PortfolioExContribution(m) = CDbl(currentRow(2))
                                             Else
-                                                MsgBox("Value " & 3 & " (" & currentRow(2) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
+                                                MsgBox("Value 3 (" & currentRow(2) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
 
                                                 InputError = True
                                             End If
                                             If IsInputNumeric(currentRow(3)) Then
                                                 GlobalVariables.PortfolioShContribution(m) = CDbl(currentRow(3))
                                             Else
-                                                MsgBox("Value " & 4 & " (" & currentRow(3) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
+                                                MsgBox("Value 4 (" & currentRow(3) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
 
                                                 InputError = True
                                             End If
                                             If IsInputNumeric(currentRow(4)) Then
                                                 GlobalVariables.PortfolioTaxContribution(m) = CDbl(currentRow(4))
                                             Else
-                                                MsgBox("Value " & 5 & " (" & currentRow(4) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
+                                                MsgBox("Value 5 (" & currentRow(4) & ") in CONTRIBUTION row " & InputCounter & " is not numeric.")
 
                                                 InputError = True
                                             End If
@@ -1368,7 +1368,7 @@ Public Class WelcomeForm
     ''' keeps pct = 0 out of the division. For example, 20 s elapsed at 25% gives an 80 s total and
     ''' 60 s remaining.
     ''' </summary>
-    Public Sub UpdateProgress(ByVal pct)
+    Public Sub UpdateProgress(ByVal pct As Double)
         ' Updates the progress form with info about the elapsed time, time remaining,
         'and percentage of calcuations performed to date, and moves the bar accordingly.
         Dim temppercent As Integer = pct * 100
@@ -1434,7 +1434,7 @@ Public Class WelcomeForm
     Public Sub DropNeverUsed()
         Dim i As Integer
         Dim j As Integer
-        Dim Drop As String
+        Dim Drop As MsgBoxResult
         Dim DropMsg As String
         GlobalVariables.nFundstoDrop = 0
         For i = 1 To GlobalVariables.NumFunds
@@ -1492,7 +1492,7 @@ Public Class WelcomeForm
     Public Sub DropUnusedLastTime()
         Dim i As Integer
         Dim j As Integer
-        Dim Drop As String
+        Dim Drop As MsgBoxResult
         Dim DropMsg As String
         GlobalVariables.nFundstoDrop = 0
         For i = 1 To GlobalVariables.NumFunds
@@ -1547,7 +1547,7 @@ Public Class WelcomeForm
     Public Sub DropLowReturn()
         Dim i As Integer
         Dim j As Integer
-        Dim Drop As String
+        Dim Drop As MsgBoxResult
         Dim DropMsg As String
         Dim nPermFunds As Integer
         GlobalVariables.nFundstoDrop = 0
@@ -1617,7 +1617,7 @@ Public Class WelcomeForm
         Dim Factor2 As Double
         Dim Factor3 As Double
         Dim Adjustment As Double
-        Dim Drop As String
+        Dim Drop As MsgBoxResult
 
         ProgressForm.Label1.Text = "Processing fund combination options"
         ' The progress form moves down 300 pixels only when it is first shown, so later counts
@@ -1683,7 +1683,7 @@ Public Class WelcomeForm
     Public Sub CountOpt(ByVal intThisFund As Integer, ByVal intPercentLimit As Integer)
         Dim intNextFund As Integer
         Dim intNewLimit As Integer
-        Dim Drop As String
+        Dim Drop As MsgBoxResult
         Dim AreWeThere As Boolean = True
 
         If intPercentLimit = 0 Then
@@ -1855,7 +1855,7 @@ Public Class WelcomeForm
         ' Sample variance is taken from running sums and divided by NumYears - 1, so at least two
         ' years of returns are needed. Single precision can leave a tiny negative value, which is
         ' clamped to zero below.
-        TempDev = (SumofSquares - ((SumReturn * SumReturn) / (1 * GlobalVariables.NumYears))) / (GlobalVariables.NumYears - 1)
+        TempDev = (SumofSquares - ((SumReturn * SumReturn) / GlobalVariables.NumYears)) / (GlobalVariables.NumYears - 1)
         If TempDev > 0 Then TempDev = Math.Sqrt(TempDev) * 100
         If TempDev < 0 Then TempDev = 0
         If TempReturn >= 0 Then
@@ -1889,7 +1889,6 @@ Public Class WelcomeForm
         Dim m As Integer
         Dim SizeofKeyGridX As Integer
         Dim SizeofKeyGridY As Integer
-        Dim SortedKeyPtrs(GlobalVariables.NumPortfolios, 3) As Object  'As Integer Redefine this so we can initialize it with nothing.
         Dim ResultsXPosition As Integer
         Dim ResultsYPosition As Integer
         Dim ResultsYLength As Integer
@@ -1899,7 +1898,6 @@ Public Class WelcomeForm
         Dim IColumn As Integer
         Dim NewLines As Integer
 
-        Dim VeryLastIndexforChart As Integer
         Dim lowestX As Double
         Dim highestX As Double
         Dim passNum As Integer
@@ -2062,7 +2060,6 @@ Public Class WelcomeForm
                         If Math.Abs(GlobalVariables.ReturnArray(IColumn) - GlobalVariables.PortfolioTargetReturn(k)) < Math.Abs(GlobalVariables.PortfolioFoundReturn(k, 1) - GlobalVariables.PortfolioTargetReturn(k)) Then
                             GlobalVariables.PortfolioFoundReturn(k, 1) = GlobalVariables.ReturnArray(IColumn)
                             GlobalVariables.PortfolioFoundDeviation(k, 1) = GlobalVariables.StdDevArray(IColumn)
-                            SortedKeyPtrs(k, 1) = IColumn
                             GlobalVariables.PortfolioIndex(k, 1) = GlobalVariables.NumResultsPtrs
                         End If
                     Next k
@@ -2070,7 +2067,6 @@ Public Class WelcomeForm
                         If Math.Abs(GlobalVariables.StdDevArray(IColumn) - GlobalVariables.PortfolioTargetDeviation(k)) < Math.Abs(GlobalVariables.PortfolioFoundDeviation(k, 3) - GlobalVariables.PortfolioTargetDeviation(k)) Then
                             GlobalVariables.PortfolioFoundReturn(k, 3) = GlobalVariables.ReturnArray(IColumn)
                             GlobalVariables.PortfolioFoundDeviation(k, 3) = GlobalVariables.StdDevArray(IColumn)
-                            SortedKeyPtrs(k, 3) = IColumn
                             GlobalVariables.PortfolioIndex(k, 3) = GlobalVariables.NumResultsPtrs
                         End If
                     Next k
@@ -2161,8 +2157,7 @@ Public Class WelcomeForm
             ' Every series except Deviation is removed. Deviation must already exist on the chart
             ' and is only emptied.
             If .Series.Count > 1 Then
-                VeryLastIndexforChart = .Series.Count - 1
-                For i = VeryLastIndexforChart To 0 Step -1
+                For i = .Series.Count - 1 To 0 Step -1
                     If .Series(i).Name = "Deviation" Then
                         .Series(i).Points.Clear()
                     Else
@@ -2270,7 +2265,7 @@ Public Class WelcomeForm
 
             'Calculate new portfolio average annual return and deviation for the test portfolio
             GlobalVariables.PortfolioAvgReturn(i) = Exp(Log(NewPortRet) / GlobalVariables.NumReturnYears(i)) - 1
-            NewPortDev = (SumofSquares - ((SumofReturns * SumofReturns) / (1 * GlobalVariables.NumReturnYears(i)))) / (GlobalVariables.NumReturnYears(i) - 1)
+            NewPortDev = (SumofSquares - ((SumofReturns * SumofReturns) / GlobalVariables.NumReturnYears(i))) / (GlobalVariables.NumReturnYears(i) - 1)
             If NewPortDev > 0 Then
                 GlobalVariables.PortfolioStdDev(i) = Math.Sqrt(NewPortDev)
             Else
@@ -2290,7 +2285,6 @@ Public Class WelcomeForm
         Dim j As Integer
         Dim k As Integer
         Dim Age As Integer
-        Dim OutsideDimension As Integer
         Dim iYears As Integer
         Dim PrevInRed As Boolean
         Dim OutputProb As Double
@@ -2360,10 +2354,6 @@ Public Class WelcomeForm
 
         End With
 
-        Dim Yung As Integer = GlobalVariables.YoungRetireAge
-
-        Dim Ole As Integer = GlobalVariables.OldRetireAge
-
 
         StochasticOutputForm.StartPosition = FormStartPosition.CenterScreen
         StochasticOutputForm.Size = New System.Drawing.Size(GlobalVariables.MaxFormWidth - 50, GlobalVariables.MaxFormHeight - 50)
@@ -2375,8 +2365,7 @@ Public Class WelcomeForm
 
             'Eliminate series still present from previous runs of this process
             If .Series.Count > 0 Then
-                OutsideDimension = .Series.Count - 1
-                For j = OutsideDimension To 0 Step -1
+                For j = .Series.Count - 1 To 0 Step -1
                     .Series.RemoveAt(j)
                 Next j
             End If
@@ -2389,8 +2378,8 @@ Public Class WelcomeForm
                 .Series(GlobalVariables.LifestyleNames(i)).ChartType = DataVisualization.Charting.SeriesChartType.Spline
                 .Series(GlobalVariables.LifestyleNames(i)).BorderWidth = 2
             Loop
-            .ChartAreas(0).AxisX.Minimum = Yung
-            .ChartAreas(0).AxisX.Maximum = Ole
+            .ChartAreas(0).AxisX.Minimum = GlobalVariables.YoungRetireAge
+            .ChartAreas(0).AxisX.Maximum = GlobalVariables.OldRetireAge
 
         End With
 
@@ -2453,7 +2442,6 @@ Public Class WelcomeForm
         Dim j As Integer
         Dim k As Integer
         Dim Age As Integer
-        Dim OutsideDimension As Integer
         Dim iYears As Integer
         Dim PrevInRed As Boolean
         Dim OutputProb As Double
@@ -2519,10 +2507,6 @@ Public Class WelcomeForm
 
         End With
 
-        Dim Yung As Integer = GlobalVariables.EarlyEndAge
-
-        Dim Ole As Integer = GlobalVariables.LateEndAge
-
 
         StochasticOutputForm.StartPosition = FormStartPosition.CenterScreen
         StochasticOutputForm.Size = New System.Drawing.Size(GlobalVariables.MaxFormWidth - 50, GlobalVariables.MaxFormHeight - 50)
@@ -2538,8 +2522,7 @@ Public Class WelcomeForm
 
             'Eliminate series still present from previous runs of this process
             If .Series.Count > 0 Then
-                OutsideDimension = .Series.Count - 1
-                For j = OutsideDimension To 0 Step -1
+                For j = .Series.Count - 1 To 0 Step -1
                     .Series.RemoveAt(j)
                 Next j
             End If
@@ -2552,8 +2535,8 @@ Public Class WelcomeForm
                 .Series(GlobalVariables.LifestyleNames(i)).ChartType = DataVisualization.Charting.SeriesChartType.Spline
                 .Series(GlobalVariables.LifestyleNames(i)).BorderWidth = 2
             Loop
-            .ChartAreas(0).AxisX.Minimum = Yung
-            .ChartAreas(0).AxisX.Maximum = Ole
+            .ChartAreas(0).AxisX.Minimum = GlobalVariables.EarlyEndAge
+            .ChartAreas(0).AxisX.Maximum = GlobalVariables.LateEndAge
 
         End With
 
@@ -2614,7 +2597,7 @@ Public Class WelcomeForm
     ''' before retirement. RetiredStochasticThing changes NumYears between calls, so this must be
     ''' rerun for each end age.
     ''' </summary>
-    Public Sub StoreCashFlows(ByVal RetirementAge As Object, ByVal LifestyleLevel As Object)
+    Public Sub StoreCashFlows(ByVal RetirementAge As Integer, ByVal LifestyleLevel As Integer)
 
         Dim i As Integer
         Dim j As Integer
@@ -2704,7 +2687,7 @@ Public Class WelcomeForm
     ''' money ran out. Balances grow at the drawn return less inflation, so they stay in start-year
     ''' terms.
     ''' </summary>
-    Public Function SavingsatEnd(ByVal RetirementAge As Object, ByVal LifestyleLevel As Object) As Double
+    Public Function SavingsatEnd(ByVal RetirementAge As Integer, ByVal LifestyleLevel As Integer) As Double
 
         Dim i As Integer
         Dim j As Integer
