@@ -25,20 +25,20 @@ Public Class CashFlowReviewForm
         End If
 
         Dim Lifestyle As Integer : Lifestyle = LifestyleChoice.SelectedIndex + 1
-        Dim Year As Integer
-        Dim RetireYear As Integer : RetireYear = YoungRetireAge + RetirementAge.SelectedIndex
-        Dim GrossIncome As Double, TotalCash As Double
+        Dim Age As Integer
+        Dim RetireAge As Integer : RetireAge = YoungRetireAge + RetirementAge.SelectedIndex
+        Dim RetirementExpenses As Double, TotalCash As Double
         Dim PensionAmount As Double
         With CashFlowGrid
             For i As Integer = 1 To NumYears
-                ' Set GrossIncome for this year.  Assume 0 before retirement year.
-                Year = StartYear + i - 1 - BirthYear
-                GrossIncome = 0
-                If Year >= RetireYear Then
-                    GrossIncome = GlobalVariables.GrossIncome * IncomeFraction(Lifestyle, i)
+                ' Set RetirementExpenses for this year.  Assume 0 before retirement year.
+                Age = StartYear + i - 1 - BirthYear
+                RetirementExpenses = 0
+                If Age >= RetireAge Then
+                    RetirementExpenses = GlobalVariables.GrossIncome * IncomeFraction(Lifestyle, i)
                 End If
-                .Rows(i - 1).Cells(3).Value = Format(GrossIncome, "0,000")
-                TotalCash = GrossIncome
+                .Rows(i - 1).Cells(3).Value = Format(RetirementExpenses, "0,000")
+                TotalCash = RetirementExpenses
                 ' Subtract pensions from TotalCash
                 For p As Integer = 1 To NumPensions
                     PensionAmount = .Rows(i - 1).Cells(3 + p).Value
@@ -61,15 +61,15 @@ Public Class CashFlowReviewForm
         End If
 
         Dim Lifestyle As Integer : Lifestyle = LifestyleChoice.SelectedIndex + 1
-        Dim Year As Integer
+        Dim Age As Integer
         Dim ContributionSum As Double = 0D
-        Dim RetireYear As Integer : RetireYear = YoungRetireAge + RetirementAge.SelectedIndex
-        Dim GrossIncome As Double, TotalCash As Double
+        Dim RetireAge As Integer : RetireAge = YoungRetireAge + RetirementAge.SelectedIndex
+        Dim RetirementExpenses As Double, TotalCash As Double
         Dim PensionAmount As Double, IndexFactor As Double
         Dim PIndex As Integer
         With CashFlowGrid
             For i As Integer = 1 To NumYears
-                Year = StartYear + i - 1 - BirthYear
+                Age = StartYear + i - 1 - BirthYear
                 ' Add contributions
                 ContributionSum = 0
                 For j As Integer = 1 To NumCurrencies
@@ -78,24 +78,24 @@ Public Class CashFlowReviewForm
                     ConversionRetirement(j) = ConversionRate(j) / (1 + ExpectedRateChange(j)) ^ i
                 Next j
                 For j As Integer = 1 To NumPortfolios
-                    If Year < RetireYear Then ContributionSum = ContributionSum + (PortfolioExContribution(j) + PortfolioShContribution(j) + PortfolioTaxContribution(j)) * PortfolioContrRatio(j, i) / ConversionRetirement(PortfolioCurrencies(j))
+                    If Age < RetireAge Then ContributionSum = ContributionSum + (PortfolioExContribution(j) + PortfolioShContribution(j) + PortfolioTaxContribution(j)) * PortfolioContrRatio(j, i) / ConversionRetirement(PortfolioCurrencies(j))
                 Next j
                 .Rows(i - 1).Cells(2).Value = Format(ContributionSum, "0,000")
 
-                ' Set GrossIncome for this year.  Assume 0 before retirement year.
-                GrossIncome = 0
-                If Year >= RetireYear Then
-                    GrossIncome = GlobalVariables.GrossIncome * IncomeFraction(Lifestyle, i)
+                ' Set RetirementExpenses for this year.  Assume 0 before retirement year.
+                RetirementExpenses = 0
+                If Age >= RetireAge Then
+                    RetirementExpenses = GlobalVariables.GrossIncome * IncomeFraction(Lifestyle, i)
                 End If
-                .Rows(i - 1).Cells(3).Value = Format(GrossIncome, "0,000")
-                TotalCash = GrossIncome
+                .Rows(i - 1).Cells(3).Value = Format(RetirementExpenses, "0,000")
+                TotalCash = RetirementExpenses
                 ' Account for pensions.  Assume that the deferred, non-indexed pensions are
                 ' converted into immediately starting, indexed annuities.
                 IndexFactor = (1 + InflationRate) ^ (i - 1)
                 For p As Integer = 1 To NumPensions
                     ' Set PensionAmount for this year.  Assume 0 before pension payments start.
                     PensionAmount = 0
-                    If Year >= PensionStartAge(p) Then
+                    If Age >= PensionStartAge(p) Then
                         ' Row of the year the pension starts; its ratio is used for every later
                         ' year. With age 40 in the first row and a start age of 65, this is row
                         ' 26.

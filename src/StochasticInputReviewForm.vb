@@ -17,14 +17,14 @@ Public Class StochasticInputReviewForm
         ' The first portfolio is shown by default, matching SelectedIndex 0 in the portfolio combo
         ' box.
         k = 1
-        Dim dataGridWidth As Integer = 50
-        Dim dataGridHeight As Integer = 20
+        Dim columnWidth As Integer = 50
+        Dim rowHeight As Integer = 20
         ' Width allows 200 for the name column plus 50 for the mixture column and each return
         ' year. For example, 10 years gives 200 + 50 × 11 = 750, capped at 80% of MaxFormWidth.
-        Dim mywidth As Integer = Math.Min(200 + dataGridWidth * (NumReturnYears(k) + 1), 0.8 * MaxFormWidth)
+        Dim mywidth As Integer = Math.Min(200 + columnWidth * (NumReturnYears(k) + 1), 0.8 * MaxFormWidth)
         ' The +2 covers the header row and the Portfolio Total row. For example, 5 investments
         ' give 20 + 20 × 7 = 160.
-        Dim myheight As Integer = 20 + dataGridHeight * (PortfolioNumInvestments(k) + 2)
+        Dim myheight As Integer = 20 + rowHeight * (PortfolioNumInvestments(k) + 2)
         StochasticPortfolioResultsForm.Size = New Size(mywidth + 200, Math.Min(MaxFormHeight, myheight + 300))
         StochasticPortfolioResultsForm.ExemptBalance.Text = CurrencySymbol(PortfolioCurrencies(k)) + PortfolioStartValExempt(k).ToString("N2")
         StochasticPortfolioResultsForm.ShelteredBalance.Text = CurrencySymbol(PortfolioCurrencies(k)) + PortfolioStartValShelter(k).ToString("N2")
@@ -40,21 +40,21 @@ Public Class StochasticInputReviewForm
 
             'set column 0 as the Investment category. Column width presumably is that for the longest category name
             .Columns(0).Width = 200
-            .Rows(0).Height = dataGridHeight
+            .Rows(0).Height = rowHeight
             .Columns(0).Name = "Investment"
             'set annual return columns with name indicating year of the return
-            .Columns(1).Width = dataGridWidth
+            .Columns(1).Width = columnWidth
             .Columns(1).Name = "Mixture"
             .Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             For i As Integer = 1 To NumReturnYears(k)
-                .Columns(i + 1).Width = dataGridWidth
+                .Columns(i + 1).Width = columnWidth
                 ' Column i + 1 is named for calendar year FirstReturnYear + i - 1.
                 .Columns(i + 1).Name = FirstReturnYear(k) + i - 1
                 .Columns(i + 1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
             Dim j As Integer
             For i As Integer = 1 To PortfolioNumInvestments(k)
-                .Rows(i - 1).Height = dataGridHeight
+                .Rows(i - 1).Height = rowHeight
                 .Rows(i - 1).Cells(0).Value = InvestmentName(k, i)
                 ' The mix is stored as a fraction, so 0.25 displays as "25.00%".
                 w = 100.0# * InvestmentMixPercent(k, i)
@@ -65,7 +65,7 @@ Public Class StochasticInputReviewForm
                 Next
             Next
             'add a total row for the whole portfolio
-            .Rows(PortfolioNumInvestments(k)).Height = dataGridHeight
+            .Rows(PortfolioNumInvestments(k)).Height = rowHeight
             .Rows(PortfolioNumInvestments(k)).Cells(0).Value = "Portfolio Total"
             ' The total row's mixture is always shown as 100% and is not summed from the
             ' investment rows.
@@ -87,7 +87,7 @@ Public Class StochasticInputReviewForm
     End Sub
 
     Private Sub CashFlowButton_Click(sender As Object, e As EventArgs) Handles CashFlowButton.Click
-        Dim k, m, j, sheltAge, retirementYear As Integer
+        Dim k, m, j, pensYear, calendarYear As Integer
         Dim contributions, retirementExpenses, retirementSavingsNeeded As Double
         Dim retirementConversion(GlobalVariables.NumCurrencies), yearInflationAdj, Amt As Double
 
@@ -109,12 +109,12 @@ Public Class StochasticInputReviewForm
         CashFlowReviewForm.RetirementAge.SelectedIndex = 0
 
         'initiate the demonstration cash flow tab with defaults
-        Dim dataGridWidth As Integer = 50
-        Dim dataGridHeight As Integer = 20
-        Dim mywidth As Integer = 200 + 50 + dataGridWidth * (NumPensions + 1)
+        Dim columnWidth As Integer = 50
+        Dim rowHeight As Integer = 20
+        Dim mywidth As Integer = 200 + 50 + columnWidth * (NumPensions + 1)
         ' Height is capped at 75% of MaxFormHeight. For example, 30 years give 20 + 20 × 31 = 640
         ' before the cap.
-        Dim myheight As Integer = Math.Min(0.75 * MaxFormHeight, 20 + dataGridHeight * (NumYears + 1))
+        Dim myheight As Integer = Math.Min(0.75 * MaxFormHeight, 20 + rowHeight * (NumYears + 1))
         With CashFlowReviewForm.CashFlowGrid
             ' The columns are year, age, contributions, expenses, one per pension, and the amount
             ' needed from savings, giving NumPensions + 5.
@@ -125,7 +125,7 @@ Public Class StochasticInputReviewForm
 
             'column 0 displays age entering the year, name indicates year of the return
             .Columns(0).Width = 40
-            .Rows(0).Height = dataGridHeight
+            .Rows(0).Height = rowHeight
             .Columns(0).Name = "Year"
             .Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
@@ -144,7 +144,7 @@ Public Class StochasticInputReviewForm
             .Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
             For j = 1 To NumPensions
-                .Columns(3 + j).Width = dataGridWidth
+                .Columns(3 + j).Width = columnWidth
                 .Columns(3 + j).Name = PensionTicker(j) + " ($)"
                 .Columns(3 + j).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
@@ -154,13 +154,13 @@ Public Class StochasticInputReviewForm
             .Columns(4 + NumPensions).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
             For k = 1 To NumYears
-                .Rows(k - 1).Height = dataGridHeight
+                .Rows(k - 1).Height = rowHeight
                 .Rows(k - 1).Cells(0).Value = StartYear + k - 1
 
                 '--contributions are net of savings and pay taxes, etc.
-                retirementYear = StartYear + k - 1
+                calendarYear = StartYear + k - 1
                 ' m is the age reached during this calendar year.
-                m = retirementYear - BirthYear
+                m = calendarYear - BirthYear
                 .Rows(k - 1).Cells(1).Value = m
                 contributions = 0.0#
                 For j = 1 To NumCurrencies
@@ -195,9 +195,9 @@ Public Class StochasticInputReviewForm
                         ' The pension start age is turned into a 1-based year index, floored at 1
                         ' when the pension began before StartYear. For example, StartYear at age
                         ' 60 and a start age of 65 give index 6.
-                        sheltAge = PensionStartAge(j) + BirthYear - StartYear + 1
-                        If sheltAge < 1 Then sheltAge = 1
-                        Amt = PensionFullAmount(j) * PensionRatios(j, sheltAge) / retirementConversion(PensionCurrency(j))
+                        pensYear = PensionStartAge(j) + BirthYear - StartYear + 1
+                        If pensYear < 1 Then pensYear = 1
+                        Amt = PensionFullAmount(j) * PensionRatios(j, pensYear) / retirementConversion(PensionCurrency(j))
                     End If
                     '--if not indexed, reduce the amount to a real value (current currency basis in first year rather than inflated)
                     If Not PensionIndexed(j) Then Amt = Amt / yearInflationAdj
