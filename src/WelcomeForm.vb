@@ -53,7 +53,7 @@ Public Class WelcomeForm
             Dim p As Integer
             Dim portcount As Integer
             Dim fundcount As Integer
-            Dim BucketCount As Integer
+            Dim LifestyleCount As Integer
             Dim PensionCount As Integer
             Dim FieldIndex As Integer
             Dim LastRatio As Double
@@ -506,7 +506,7 @@ Public Class WelcomeForm
 
                                             InputError = True
                                         End If
-                                        BucketCount = 0
+                                        LifestyleCount = 0
                                         ReDim GlobalVariables.LifestyleTicker(GlobalVariables.NumLifestyles)
                                         ReDim GlobalVariables.LifestyleNames(GlobalVariables.NumLifestyles)
                                         ' IncomeFraction is sized by NumYears, so NUMLIFESTYLES
@@ -520,14 +520,14 @@ Public Class WelcomeForm
                                         MsgBox("Row " & InputCounter & " in the data input file (keyword=" & FirstWord & ") has too few fields. ")
                                         InputError = True
                                     Else
-                                        BucketCount = BucketCount + 1
-                                        If BucketCount > GlobalVariables.NumLifestyles Then
+                                        LifestyleCount = LifestyleCount + 1
+                                        If LifestyleCount > GlobalVariables.NumLifestyles Then
                                             MsgBox("More LIFESTYLE rows encountered than the number of funds specified (" & GlobalVariables.NumLifestyles & ").")
 
                                             InputError = True
                                         Else
-                                            GlobalVariables.LifestyleTicker(BucketCount) = currentRow(1)
-                                            GlobalVariables.LifestyleNames(BucketCount) = currentRow(2)
+                                            GlobalVariables.LifestyleTicker(LifestyleCount) = currentRow(1)
+                                            GlobalVariables.LifestyleNames(LifestyleCount) = currentRow(2)
                                             FieldsPassed = Max(0, GlobalVariables.StartYear - GlobalVariables.BirthYear - GlobalVariables.YoungRetireAge)
                                             For k = 1 To GlobalVariables.NumYears
                                                 ' Years before the earliest retirement age need no
@@ -538,11 +538,11 @@ Public Class WelcomeForm
                                                 ' the ages before STARTYEAR on, so each year reads
                                                 ' the field of its own age.
                                                 If k < GlobalVariables.YoungRetireAge + GlobalVariables.BirthYear - GlobalVariables.StartYear + 1 Then
-                                                    GlobalVariables.IncomeFraction(BucketCount, k) = 0
+                                                    GlobalVariables.IncomeFraction(LifestyleCount, k) = 0
                                                 Else
                                                     FieldsPassed = FieldsPassed + 1
                                                     If IsInputNumeric(currentRow(2 + FieldsPassed)) Then
-                                                        GlobalVariables.IncomeFraction(BucketCount, k) = CDbl(currentRow(2 + FieldsPassed))
+                                                        GlobalVariables.IncomeFraction(LifestyleCount, k) = CDbl(currentRow(2 + FieldsPassed))
                                                     Else
                                                         MsgBox("Value " & 3 + FieldsPassed & " (" & currentRow(2 + FieldsPassed) & ") in LIFESTYLE row " & InputCounter & " is not numeric.")
                                                         InputError = True
@@ -1163,9 +1163,9 @@ Public Class WelcomeForm
         Else
             If GlobalVariables.RunType = "Stochastic" Then
                 If GlobalVariables.LifeStage = "Saving" Then
-                    StochasticThing()
+                    StochasticCalculations()
                 Else
-                    RetiredStochasticThing()
+                    RetiredStochasticCalculations()
                 End If
             Else
                 MsgBox("No calculations defined for runtype of " & GlobalVariables.RunType & ".")
@@ -1617,7 +1617,7 @@ Public Class WelcomeForm
         Dim Factor2 As Double
         Dim Factor3 As Double
         Dim Adjustment As Double
-        Dim Drop As MsgBoxResult
+        Dim Response As MsgBoxResult
 
         ProgressForm.Label1.Text = "Processing fund combination options"
         ' The progress form moves down 300 pixels only when it is first shown, so later counts
@@ -1661,12 +1661,12 @@ Public Class WelcomeForm
             GlobalVariables.ExecutionTime = (GlobalVariables.ExecutionTime * Adjustment) / 60
             If GlobalVariables.ExecutionTime > 1 Then
                 If GlobalVariables.ExecutionTime < 60 Then
-                    Drop = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " minutes." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " minutes." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
                 Else
                     GlobalVariables.ExecutionTime = GlobalVariables.ExecutionTime / 60
-                    Drop = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " hours." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " hours." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
                 End If
-                If Drop = vbNo Then
+                If Response = vbNo Then
                     ProgressForm.Hide()
                     GlobalVariables.GoAheadwithRun = False
                 End If
@@ -1683,7 +1683,7 @@ Public Class WelcomeForm
     Public Sub CountOpt(ByVal intThisFund As Integer, ByVal intPercentLimit As Integer)
         Dim intNextFund As Integer
         Dim intNewLimit As Integer
-        Dim Drop As MsgBoxResult
+        Dim Response As MsgBoxResult
         Dim AreWeThere As Boolean = True
 
         If intPercentLimit = 0 Then
@@ -1716,8 +1716,8 @@ Public Class WelcomeForm
                 End With
 
                 If GlobalVariables.GintTotalOpts > GlobalVariables.GintHugeOpts Then
-                    Drop = MsgBox("Execution time is likely to be long." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
-                    If Drop = vbNo Then
+                    Response = MsgBox("Execution time is likely to be long." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    If Response = vbNo Then
                         ' One billion stops the Do While at every recursion level. It is also
                         ' above the 500 million ceiling in CountOptCaller, so the run is refused
                         ' there.
@@ -1808,12 +1808,12 @@ Public Class WelcomeForm
     ''' </summary>
     Public Sub RecordResults()
         Dim i As Integer
-        Dim BeginYear As Single = 1
+        Dim CompoundGrowth As Single = 1
         Dim SumReturn As Single = 0
         Dim SumofSquares As Single = 0
 
-        Dim LinesDone As Integer
-        Dim OptsDone As Integer
+        Dim PercentBefore As Integer
+        Dim PercentDone As Integer
         Dim Year As Integer
         Dim ThisYrReturn As Single
         Dim TempReturn As Single
@@ -1823,12 +1823,12 @@ Public Class WelcomeForm
         ' hundred refreshes however many mixes exist. The ratio assumes GintTotalOpts from
         ' CountOpt equals the number of mixes FundCalc visits. The cap at 100 absorbs any
         ' overshoot.
-        LinesDone = CInt(Round((GlobalVariables.GintOptions / GlobalVariables.GintTotalOpts) * 100, 0))
+        PercentBefore = CInt(Round((GlobalVariables.GintOptions / GlobalVariables.GintTotalOpts) * 100, 0))
         GlobalVariables.GintOptions = (GlobalVariables.GintOptions + 1)
-        OptsDone = CInt(Round((GlobalVariables.GintOptions / GlobalVariables.GintTotalOpts) * 100, 0))
-        If OptsDone <> LinesDone Then
-            If OptsDone > 100 Then OptsDone = 100
-            UpdateProgress(OptsDone / 100)
+        PercentDone = CInt(Round((GlobalVariables.GintOptions / GlobalVariables.GintTotalOpts) * 100, 0))
+        If PercentDone <> PercentBefore Then
+            If PercentDone > 100 Then PercentDone = 100
+            UpdateProgress(PercentDone / 100)
         End If
 
         For Year = 1 To GlobalVariables.NumYears
@@ -1842,7 +1842,7 @@ Public Class WelcomeForm
             ' so dividing by 100 gives the mix's fractional return. For example, 60% at 0.10 plus
             ' 40% at 0.02 gives 6.8 / 100 = 0.068.
             ThisYrReturn = ThisYrReturn / 100
-            BeginYear = BeginYear * (1 + ThisYrReturn)
+            CompoundGrowth = CompoundGrowth * (1 + ThisYrReturn)
             SumReturn = SumReturn + ThisYrReturn
             SumofSquares = SumofSquares + (ThisYrReturn * ThisYrReturn)
         Next Year
@@ -1851,7 +1851,7 @@ Public Class WelcomeForm
         ' raised to the power 1 / NumYears. Two years of +10% and -5% give 1.045, whose square
         ' root is 1.0223, so 2.23%. If the product is zero or below, Log gives no finite value and
         ' the mix is never recorded.
-        TempReturn = ((Exp(Log(BeginYear) / GlobalVariables.NumYears) - 1) * 100)
+        TempReturn = ((Exp(Log(CompoundGrowth) / GlobalVariables.NumYears) - 1) * 100)
         ' Sample variance is taken from running sums and divided by NumYears - 1, so at least two
         ' years of returns are needed. Single precision can leave a tiny negative value, which is
         ' clamped to zero below.
@@ -1864,15 +1864,15 @@ Public Class WelcomeForm
             ' deviation seen so far, so a later mix in the same bin replaces it only if strictly
             ' less volatile. Negative returns are never recorded. The 500 bins cover returns up to
             ' about 50%.
-            Dim TempDevIndex As Integer = Max(1, Int((TempReturn + 0.05) * 10))
-            If TempDev < GlobalVariables.StdDevArray(TempDevIndex) Then
+            Dim ReturnBin As Integer = Max(1, Int((TempReturn + 0.05) * 10))
+            If TempDev < GlobalVariables.StdDevArray(ReturnBin) Then
                 i = 0
                 Do While i < GlobalVariables.NumFunds
                     i = i + 1
-                    GlobalVariables.GintPercentArray(i, TempDevIndex) = GlobalVariables.GintPercent(i)
+                    GlobalVariables.GintPercentArray(i, ReturnBin) = GlobalVariables.GintPercent(i)
                 Loop
-                GlobalVariables.ReturnArray(TempDevIndex) = TempReturn
-                GlobalVariables.StdDevArray(TempDevIndex) = TempDev
+                GlobalVariables.ReturnArray(ReturnBin) = TempReturn
+                GlobalVariables.StdDevArray(ReturnBin) = TempDev
             End If
         End If
 
@@ -1889,23 +1889,23 @@ Public Class WelcomeForm
         Dim m As Integer
         Dim SizeofKeyGridX As Integer
         Dim SizeofKeyGridY As Integer
-        Dim ResultsXPosition As Integer
-        Dim ResultsYPosition As Integer
+        Dim ResultsColumnWidth As Integer
+        Dim ResultsRowHeight As Integer
         Dim ResultsYLength As Integer
 
         Dim SizeofResultsGridX As Integer
         Dim SizeofResultsGridY As Integer
         Dim IColumn As Integer
-        Dim NewLines As Integer
+        Dim PortfolioColumns As Integer
 
         Dim lowestX As Double
         Dim highestX As Double
-        Dim passNum As Integer
+        Dim PortfolioNum As Integer
 
-        ResultsXPosition = 50
-        ResultsYPosition = 20
+        ResultsColumnWidth = 50
+        ResultsRowHeight = 20
         SizeofKeyGridX = 300
-        SizeofKeyGridY = 20 + ResultsYPosition * (GlobalVariables.NumFunds + 1)
+        SizeofKeyGridY = 20 + ResultsRowHeight * (GlobalVariables.NumFunds + 1)
 
 
         OutputForm.Label1.Text = GlobalVariables.AnalyzerRunName
@@ -1936,11 +1936,11 @@ Public Class WelcomeForm
             .Columns(0).Name = "Symbol"
             .Columns(1).Name = "Fund Name"
             .Size = New System.Drawing.Size(SizeofKeyGridX, SizeofKeyGridY)
-            .Columns(0).Width = ResultsXPosition                             'Set the column width
-            .Columns(1).Width = SizeofKeyGridX - ResultsXPosition - 20       'Set the column width
+            .Columns(0).Width = ResultsColumnWidth                             'Set the column width
+            .Columns(1).Width = SizeofKeyGridX - ResultsColumnWidth - 20       'Set the column width
 
             For i = 1 To GlobalVariables.NumFunds   'Fill the key grid of funds. Also set FundPrint to False (not printed) for all funds.
-                .Rows(i - 1).Height = ResultsYPosition
+                .Rows(i - 1).Height = ResultsRowHeight
                 .Rows(i - 1).Cells(0).Value = GlobalVariables.FundTicker(i)
                 .Rows(i - 1).Cells(1).Value = GlobalVariables.FundName(i)
                 GlobalVariables.FundPrint(i) = False
@@ -1996,7 +1996,7 @@ Public Class WelcomeForm
         'Sort the funds in order of highest to lowest allocations
         ReverseBubbleSortPointers(GlobalVariables.MaxFundPercent, GlobalVariables.FundBackPtrs)
 
-        ResultsXPosition = 70
+        ResultsColumnWidth = 70
         i = 0
         k = 2
         Do While i < GlobalVariables.NumFunds
@@ -2008,11 +2008,11 @@ Public Class WelcomeForm
 
         ' Two leading columns plus one 70-pixel column per used fund, capped at the screen width
         ' less 50.
-        SizeofResultsGridX = Min(GlobalVariables.MaxFormWidth - 50, ResultsXPosition * k)
-        ResultsYPosition = 20
+        SizeofResultsGridX = Min(GlobalVariables.MaxFormWidth - 50, ResultsColumnWidth * k)
+        ResultsRowHeight = 20
         ResultsYLength = j + 1
         If ResultsYLength > 30 Then ResultsYLength = 30
-        SizeofResultsGridY = Min(GlobalVariables.MaxFormHeight - 50, ResultsYPosition * (ResultsYLength + 1))
+        SizeofResultsGridY = Min(GlobalVariables.MaxFormHeight - 50, ResultsRowHeight * (ResultsYLength + 1))
 
         With OutputForm.ResultsGrid
             .RowCount = j
@@ -2032,7 +2032,7 @@ Public Class WelcomeForm
                 If GlobalVariables.FundPrint(GlobalVariables.FundBackPtrs(i)) Then
                     k = k + 1
                     .Columns(k + 1).Name = GlobalVariables.FundTicker(GlobalVariables.FundBackPtrs(i))  'Set the column name
-                    .Columns(k + 1).Width = ResultsXPosition                                   'Set the column width
+                    .Columns(k + 1).Width = ResultsColumnWidth                                   'Set the column width
                     .Columns(k + 1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight         'Set the column alignment
                 End If
             Loop
@@ -2040,7 +2040,7 @@ Public Class WelcomeForm
             ' Trims the columns to the funds actually used, in descending order of largest share.
             .ColumnCount = k + 2
             ' The portfolio grid has an extra leading name column, hence k + 3.
-            NewLines = k + 3
+            PortfolioColumns = k + 3
 
             IColumn = 0
             j = 0
@@ -2050,7 +2050,7 @@ Public Class WelcomeForm
                 If GlobalVariables.StdDevArray(IColumn) < GlobalVariables.sngMillions And GlobalVariables.StdDevArray(IColumn) < GlobalVariables.StdDevMin(IColumn) Then
                     GlobalVariables.NumResultsPtrs = GlobalVariables.NumResultsPtrs + 1
                     GlobalVariables.ResultsGridPtrs(GlobalVariables.NumResultsPtrs) = IColumn
-                    .Rows(j).Height = ResultsYPosition
+                    .Rows(j).Height = ResultsRowHeight
                     .Rows(j).Cells(0).Value = Math.Round(GlobalVariables.ReturnArray(IColumn), 2)
                     .Rows(j).Cells(1).Value = Math.Round(GlobalVariables.StdDevArray(IColumn), 2)
                     For k = 1 To GlobalVariables.NumPortfolios
@@ -2101,9 +2101,9 @@ Public Class WelcomeForm
 
         With PortfoliosForm.ResultsGrid
             .RowCount = GlobalVariables.NumPortfolios
-            .ColumnCount = NewLines
+            .ColumnCount = PortfolioColumns
             SizeofResultsGridX = Min(GlobalVariables.MaxFormWidth - 50, SizeofResultsGridX + 100)
-            SizeofResultsGridY = Min(GlobalVariables.MaxFormHeight - 150, ResultsYPosition * (GlobalVariables.NumPortfolios + 1) + 50)
+            SizeofResultsGridY = Min(GlobalVariables.MaxFormHeight - 150, ResultsRowHeight * (GlobalVariables.NumPortfolios + 1) + 50)
             .Size = New System.Drawing.Size(SizeofResultsGridX, SizeofResultsGridY)
             .Columns(0).Name = "Portfolio Name"                           'Set the key column name
             .Columns(0).Width = 100
@@ -2121,7 +2121,7 @@ Public Class WelcomeForm
                 If GlobalVariables.FundPrint(GlobalVariables.FundBackPtrs(i)) Then
                     k = k + 1
                     .Columns(k + 2).Name = GlobalVariables.FundTicker(GlobalVariables.FundBackPtrs(i))    'Set the column name
-                    .Columns(k + 2).Width = ResultsXPosition                                     'Set the column width
+                    .Columns(k + 2).Width = ResultsColumnWidth                                     'Set the column width
                     .Columns(k + 2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight           'Set the column alignment
                 End If
             Loop
@@ -2129,7 +2129,7 @@ Public Class WelcomeForm
             'Transfer data from the key grid to the portfolio names, return, and deviations.
             'first make the rows "real" then populate them.
             For j = 1 To GlobalVariables.NumPortfolios
-                .Rows(j - 1).Height = ResultsYPosition
+                .Rows(j - 1).Height = ResultsRowHeight
                 .Rows(j - 1).Cells(0).Value = GlobalVariables.PortfolioName(j)
                 .Rows(j - 1).Cells(1).Value = Math.Round(GlobalVariables.PortfolioFoundReturn(j, 2), 2)
                 .Rows(j - 1).Cells(2).Value = Math.Round(GlobalVariables.PortfolioFoundDeviation(j, 2), 2)
@@ -2199,17 +2199,17 @@ Public Class WelcomeForm
             .ChartAreas(0).AxisX.Minimum = Math.Floor(lowestX)
             .ChartAreas(0).AxisX.Maximum = Math.Ceiling(highestX)
 
-            For passNum = 1 To GlobalVariables.NumPortfolios
+            For PortfolioNum = 1 To GlobalVariables.NumPortfolios
                 ' Each portfolio is drawn as a vertical line at its chosen return, from 0 to 100
                 ' on the Y axis. Series are looked up by name, so short names must be distinct and
                 ' must not clash with fund tickers or with Deviation.
-                .Series.Add(GlobalVariables.PortfolioShortName(passNum))
-                .Series(GlobalVariables.PortfolioShortName(passNum)).ChartType = DataVisualization.Charting.SeriesChartType.Line
-                .Series(GlobalVariables.PortfolioShortName(passNum)).BorderWidth = 3
-                .Series(GlobalVariables.PortfolioShortName(passNum)).LegendText = GlobalVariables.PortfolioName(passNum) & " Portfolio"
-                .Series(GlobalVariables.PortfolioShortName(passNum)).YValuesPerPoint = 2
-                .Series(GlobalVariables.PortfolioShortName(passNum)).Points.AddXY(GlobalVariables.PortfolioFoundReturn(passNum, 2), 0)
-                .Series(GlobalVariables.PortfolioShortName(passNum)).Points.AddXY(GlobalVariables.PortfolioFoundReturn(passNum, 2), 100)
+                .Series.Add(GlobalVariables.PortfolioShortName(PortfolioNum))
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).ChartType = DataVisualization.Charting.SeriesChartType.Line
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).BorderWidth = 3
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).LegendText = GlobalVariables.PortfolioName(PortfolioNum) & " Portfolio"
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).YValuesPerPoint = 2
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).Points.AddXY(GlobalVariables.PortfolioFoundReturn(PortfolioNum, 2), 0)
+                .Series(GlobalVariables.PortfolioShortName(PortfolioNum)).Points.AddXY(GlobalVariables.PortfolioFoundReturn(PortfolioNum, 2), 100)
             Next
 
 
@@ -2280,7 +2280,7 @@ Public Class WelcomeForm
     ''' For each lifestyle and each retirement age, runs NumTrials simulations. The share of trials
     ''' ending below zero is recorded as the chance of outliving the money by EndAge.
     ''' </summary>
-    Public Sub StochasticThing()
+    Public Sub StochasticCalculations()
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
@@ -2289,8 +2289,8 @@ Public Class WelcomeForm
         Dim PrevInRed As Boolean
         Dim OutputProb As Double
         Dim OutputPct As Double
-        Dim TempData As Double
-        Dim TempProb As Double
+        Dim SavingsLeft As Double
+        Dim TrialsRunOut As Double
         Dim spot As Integer
 
 
@@ -2302,19 +2302,19 @@ Public Class WelcomeForm
         ' Size the grid based on number of columns and rows
         Dim ColWidth As Integer = 60
         Dim myIColumn As Integer = 2 + GlobalVariables.NumLifestyles
-        Dim resultsFormX As Integer
+        Dim ResultsGridWidth As Integer
         ' Grid width is 120 pixels for the two age columns plus 60 per lifestyle, capped at the
         ' screen width less 50. Three lifestyles give 300.
-        resultsFormX = Min(GlobalVariables.MaxFormWidth - 50, 120 + ColWidth * (myIColumn - 2))
+        ResultsGridWidth = Min(GlobalVariables.MaxFormWidth - 50, 120 + ColWidth * (myIColumn - 2))
 
-        Dim ResultsYPosition As Integer
+        Dim ResultsRowHeight As Integer
         Dim myIRow As Integer
-        ResultsYPosition = 20
+        ResultsRowHeight = 20
         myIRow = GlobalVariables.OldRetireAge - GlobalVariables.YoungRetireAge
         ' The grid's height is capped at about 30 rows.
         If myIRow > 30 Then myIRow = 30
-        Dim resultslistY As Integer
-        resultslistY = Min(GlobalVariables.MaxFormHeight - 200, ResultsYPosition * (myIRow + 3))
+        Dim ResultsGridHeight As Integer
+        ResultsGridHeight = Min(GlobalVariables.MaxFormHeight - 200, ResultsRowHeight * (myIRow + 3))
 
         StochasticOutputForm.Label2.Text = "Probability of Outliving Your Money (by age " & GlobalVariables.EndAge & ")"
 
@@ -2322,7 +2322,7 @@ Public Class WelcomeForm
             .RowCount = GlobalVariables.OldRetireAge - GlobalVariables.YoungRetireAge + 1
             .ColumnCount = myIColumn
 
-            .Size = New System.Drawing.Size(resultsFormX, resultslistY)
+            .Size = New System.Drawing.Size(ResultsGridWidth, ResultsGridHeight)
 
 
             .Columns(0).Name = "Year"                           'Set the column name
@@ -2345,7 +2345,7 @@ Public Class WelcomeForm
                 For Age = GlobalVariables.YoungRetireAge To GlobalVariables.OldRetireAge
                     iYears = Age + GlobalVariables.BirthYear - GlobalVariables.StartYear + 1
                     spot = spot + 1
-                    .Rows(spot).Height = ResultsYPosition
+                    .Rows(spot).Height = ResultsRowHeight
                     .Rows(spot).Cells(0).Value = iYears + GlobalVariables.StartYear - 1
                     .Rows(spot).Cells(1).Value = Age
                 Next Age
@@ -2360,8 +2360,8 @@ Public Class WelcomeForm
 
         With StochasticOutputForm.StochasticChart
             'Location and size of the chart on the form
-            .Location = New Point(Math.Max((resultsFormX + 100), 0.3 * GlobalVariables.MaxFormWidth), StochasticOutputForm.ResultsGrid.Location.Y)
-            .Size = New System.Drawing.Size(0.6 * (GlobalVariables.MaxFormWidth - resultsFormX), Min(0.4 * (GlobalVariables.MaxFormWidth - resultsFormX), (GlobalVariables.MaxFormHeight - 300)))
+            .Location = New Point(Math.Max((ResultsGridWidth + 100), 0.3 * GlobalVariables.MaxFormWidth), StochasticOutputForm.ResultsGrid.Location.Y)
+            .Size = New System.Drawing.Size(0.6 * (GlobalVariables.MaxFormWidth - ResultsGridWidth), Min(0.4 * (GlobalVariables.MaxFormWidth - ResultsGridWidth), (GlobalVariables.MaxFormHeight - 300)))
 
             'Eliminate series still present from previous runs of this process
             If .Series.Count > 0 Then
@@ -2403,19 +2403,19 @@ Public Class WelcomeForm
                     ' the trials. Every trial then draws fresh random returns against the same
                     ' flows.
                     StoreCashFlows(Age, i)
-                    TempProb = 0
+                    TrialsRunOut = 0
                     For k = 1 To GlobalVariables.NumTrials
                         'Call the sub that runs down the cashflows with a retirement age of age and then show how much is left in the kitty
                         'in final yrs dollars. Use this info to calculate the probability of the kitty going negative (outliving the money.)
                         GlobalVariables.trialnumber = k
-                        TempData = SavingsatEnd(Age, i)
-                        If TempData < 0 Then
-                            TempProb = TempProb + 1
+                        SavingsLeft = SavingsatEnd(Age, i)
+                        If SavingsLeft < 0 Then
+                            TrialsRunOut = TrialsRunOut + 1
                         End If
                     Next k
                     ' NumTrials must be positive. For example, 1,000 trials with 37 ending below
                     ' zero give 0.037, shown as 3.7%.
-                    OutputProb = TempProb / GlobalVariables.NumTrials
+                    OutputProb = TrialsRunOut / GlobalVariables.NumTrials
                     GlobalVariables.ProbabilitiesTable(Age - GlobalVariables.YoungRetireAge + 1, i) = OutputProb
                 Else
                     GlobalVariables.ProbabilitiesTable(Age - GlobalVariables.YoungRetireAge + 1, i) = 0
@@ -2437,7 +2437,7 @@ Public Class WelcomeForm
     ''' In the retired version, retirement is fixed at YoungRetireAge and the end age runs from
     ''' EarlyEndAge to LateEndAge. Each end age sets the length of the simulated horizon.
     ''' </summary>
-    Public Sub RetiredStochasticThing()
+    Public Sub RetiredStochasticCalculations()
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
@@ -2446,8 +2446,8 @@ Public Class WelcomeForm
         Dim PrevInRed As Boolean
         Dim OutputProb As Double
         Dim OutputPct As Double
-        Dim TempData As Double
-        Dim TempProb As Double
+        Dim SavingsLeft As Double
+        Dim TrialsRunOut As Double
         Dim spot As Integer
 
 
@@ -2458,16 +2458,16 @@ Public Class WelcomeForm
         ' Size the grid based on number of columns and rows
         Dim ColWidth As Integer = 60
         Dim myIColumn As Integer = 2 + GlobalVariables.NumLifestyles
-        Dim resultsFormX As Integer
-        resultsFormX = Min(GlobalVariables.MaxFormWidth - 50, 120 + ColWidth * (myIColumn - 2))
+        Dim ResultsGridWidth As Integer
+        ResultsGridWidth = Min(GlobalVariables.MaxFormWidth - 50, 120 + ColWidth * (myIColumn - 2))
 
-        Dim ResultsYPosition As Integer
+        Dim ResultsRowHeight As Integer
         Dim myIRow As Integer
-        ResultsYPosition = 20
+        ResultsRowHeight = 20
         myIRow = GlobalVariables.LateEndAge - GlobalVariables.EarlyEndAge
         If myIRow > 30 Then myIRow = 30
-        Dim resultslistY As Integer
-        resultslistY = Min(GlobalVariables.MaxFormHeight - 200, ResultsYPosition * (myIRow + 4))
+        Dim ResultsGridHeight As Integer
+        ResultsGridHeight = Min(GlobalVariables.MaxFormHeight - 200, ResultsRowHeight * (myIRow + 4))
 
         StochasticOutputForm.Label2.Text = "Probability of Outliving Your Money Versus Age"
 
@@ -2475,7 +2475,7 @@ Public Class WelcomeForm
             .RowCount = GlobalVariables.LateEndAge - GlobalVariables.EarlyEndAge + 1
             .ColumnCount = myIColumn
 
-            .Size = New System.Drawing.Size(resultsFormX, resultslistY)
+            .Size = New System.Drawing.Size(ResultsGridWidth, ResultsGridHeight)
 
 
             .Columns(0).Name = "Year"                           'Set the column name
@@ -2498,7 +2498,7 @@ Public Class WelcomeForm
                 For Age = GlobalVariables.EarlyEndAge To GlobalVariables.LateEndAge
                     iYears = Age + GlobalVariables.BirthYear - GlobalVariables.StartYear + 1
                     spot = spot + 1
-                    .Rows(spot).Height = ResultsYPosition
+                    .Rows(spot).Height = ResultsRowHeight
                     .Rows(spot).Cells(0).Value = iYears + GlobalVariables.StartYear - 1
                     .Rows(spot).Cells(1).Value = Age
                 Next Age
@@ -2513,8 +2513,8 @@ Public Class WelcomeForm
 
         With StochasticOutputForm.StochasticChart
             'Location and size of the chart on the form
-            .Location = New Point(Math.Max((resultsFormX + 100), 0.3 * GlobalVariables.MaxFormWidth), StochasticOutputForm.ResultsGrid.Location.Y)
-            .Size = New System.Drawing.Size(0.6 * (GlobalVariables.MaxFormWidth - resultsFormX), Min(0.4 * (GlobalVariables.MaxFormWidth - resultsFormX), (GlobalVariables.MaxFormHeight - 300)))
+            .Location = New Point(Math.Max((ResultsGridWidth + 100), 0.3 * GlobalVariables.MaxFormWidth), StochasticOutputForm.ResultsGrid.Location.Y)
+            .Size = New System.Drawing.Size(0.6 * (GlobalVariables.MaxFormWidth - ResultsGridWidth), Min(0.4 * (GlobalVariables.MaxFormWidth - ResultsGridWidth), (GlobalVariables.MaxFormHeight - 300)))
 
 
             .ChartAreas(0).AxisX.Title = "Age to Which Money May Last"
@@ -2559,17 +2559,17 @@ Public Class WelcomeForm
                     GlobalVariables.EndAge = Age
                     GlobalVariables.NumYears = GlobalVariables.BirthYear + GlobalVariables.EndAge - GlobalVariables.StartYear + 1
                     StoreCashFlows(GlobalVariables.YoungRetireAge, i)
-                    TempProb = 0
+                    TrialsRunOut = 0
                     For k = 1 To GlobalVariables.NumTrials
                         'Call the sub that runs down the cashflows with a retirement age of age and then show how much is left in the kitty
                         'in final yrs dollars. Use this info to calculate the probability of the kitty going negative (outliving the money.)
                         GlobalVariables.trialnumber = k
-                        TempData = SavingsatEnd(GlobalVariables.YoungRetireAge, i)
-                        If TempData < 0 Then
-                            TempProb = TempProb + 1
+                        SavingsLeft = SavingsatEnd(GlobalVariables.YoungRetireAge, i)
+                        If SavingsLeft < 0 Then
+                            TrialsRunOut = TrialsRunOut + 1
                         End If
                     Next k
-                    OutputProb = TempProb / GlobalVariables.NumTrials
+                    OutputProb = TrialsRunOut / GlobalVariables.NumTrials
                     GlobalVariables.ProbabilitiesTable(Age - GlobalVariables.EarlyEndAge + 1, i) = OutputProb
                 Else
                     GlobalVariables.ProbabilitiesTable(Age - GlobalVariables.EarlyEndAge + 1, i) = 1
@@ -2594,15 +2594,15 @@ Public Class WelcomeForm
     ''' <summary>
     ''' Builds YearlyCashFlows(1..NumYears) for one lifestyle: the spending each year that savings
     ''' must cover after pensions. It also fills YearlyContributions per portfolio for the years
-    ''' before retirement. RetiredStochasticThing changes NumYears between calls, so this must be
-    ''' rerun for each end age.
+    ''' before retirement. RetiredStochasticCalculations changes NumYears between calls, so this
+    ''' must be rerun for each end age.
     ''' </summary>
     Public Sub StoreCashFlows(ByVal RetirementAge As Integer, ByVal LifestyleLevel As Integer)
 
         Dim i As Integer
         Dim j As Integer
         Dim PensYear As Integer
-        Dim ConverttoTargYear As Integer
+        Dim Age As Integer
 
         Dim ConversionRates(GlobalVariables.NumCurrencies) As Double
         Dim YrlyGrossIncome As Double
@@ -2611,7 +2611,7 @@ Public Class WelcomeForm
         Dim PensionPayment As Double
 
         For j = 1 To GlobalVariables.NumYears
-            ConverttoTargYear = GlobalVariables.StartYear + j - 1 - GlobalVariables.BirthYear
+            Age = GlobalVariables.StartYear + j - 1 - GlobalVariables.BirthYear
             ' Must convert everything to final years $, so let's get the conversion rates for each
             ' Currency to final years $ for this calculation.
             For i = 1 To GlobalVariables.NumCurrencies
@@ -2623,10 +2623,10 @@ Public Class WelcomeForm
             'For each year, see how much I'm going to put into the portfolios.
             ' Contributions stop starting in the year we retire.
             For i = 1 To GlobalVariables.NumPortfolios
-                ' ConverttoTargYear is the age reached in year j: a start of 2020 and a birth of
+                ' Age is the age reached in year j: a start of 2020 and a birth of
                 ' 1960 give age 60 in year 1. Contributions run while that age is below
                 ' RetirementAge and scale with that year's CONTRIBUTION ratio.
-                If ConverttoTargYear < RetirementAge Then
+                If Age < RetirementAge Then
                     GlobalVariables.YearlyContributions(i, j) = (GlobalVariables.PortfolioExContribution(i) + GlobalVariables.PortfolioShContribution(i) + GlobalVariables.PortfolioTaxContribution(i)) * GlobalVariables.PortfolioContrRatio(i, j)
                 Else
                     GlobalVariables.YearlyContributions(i, j) = 0
@@ -2641,7 +2641,7 @@ Public Class WelcomeForm
             'Then fit out the taxable portion of the remaining pension amounts and subtract from Net income.
 
             YrlyGrossIncome = 0
-            If ConverttoTargYear >= GlobalVariables.YoungRetireAge Then
+            If Age >= GlobalVariables.YoungRetireAge Then
                 YrlyGrossIncome = GlobalVariables.GrossIncome * GlobalVariables.IncomeFraction(LifestyleLevel, j)
             End If
             YrlyNetIncome = YrlyGrossIncome
@@ -2651,7 +2651,7 @@ Public Class WelcomeForm
             For i = 1 To GlobalVariables.NumPensions
 
                 PensionPayment = 0
-                If ConverttoTargYear >= GlobalVariables.PensionStartAge(i) Then
+                If Age >= GlobalVariables.PensionStartAge(i) Then
                     ' The ratio is read once, at the year of the chosen start age, and held for
                     ' every later year. A start age that falls before the first simulated year
                     ' uses year 1.
@@ -2691,13 +2691,13 @@ Public Class WelcomeForm
 
         Dim i As Integer
         Dim j As Integer
-        Dim iYears As Integer
+        Dim Age As Integer
         Dim ConversionRates(GlobalVariables.NumCurrencies) As Double
         Dim PortfolioStartValue(GlobalVariables.NumPortfolios) As Double
-        Dim ExemptPortfolios(GlobalVariables.NumPortfolios) As Double
-        Dim TaxablePortfolios(GlobalVariables.NumPortfolios) As Double
+        Dim ShelteredShares(GlobalVariables.NumPortfolios) As Double
+        Dim TaxableShares(GlobalVariables.NumPortfolios) As Double
         Dim TotalStartValues As Double
-        Dim CoeffofVariation As Double
+        Dim YearReturn As Double
         Dim PortfolioTotalContribution As Double
         Dim WithdrawalAmount(GlobalVariables.NumPortfolios) As Double
 
@@ -2706,12 +2706,12 @@ Public Class WelcomeForm
         TotalStartValues = 0
         For i = 1 To GlobalVariables.NumPortfolios
             PortfolioStartValue(i) = GlobalVariables.PortfolioStartValExempt(i) + GlobalVariables.PortfolioStartValShelter(i) + GlobalVariables.PortfolioStartValTaxable(i)
-            ' ExemptPortfolios holds the sheltered share and TaxablePortfolios the taxable share
+            ' ShelteredShares and TaxableShares hold the sheltered and the taxable share
             ' of each portfolio's starting value. They drive the tax gross-up on withdrawals and
             ' the tax drag on returns. A portfolio that starts empty keeps shares of 0.
             If PortfolioStartValue(i) > 0 Then
-                ExemptPortfolios(i) = GlobalVariables.PortfolioStartValShelter(i) / PortfolioStartValue(i)
-                TaxablePortfolios(i) = GlobalVariables.PortfolioStartValTaxable(i) / PortfolioStartValue(i)
+                ShelteredShares(i) = GlobalVariables.PortfolioStartValShelter(i) / PortfolioStartValue(i)
+                TaxableShares(i) = GlobalVariables.PortfolioStartValTaxable(i) / PortfolioStartValue(i)
             End If
             TotalStartValues = TotalStartValues + PortfolioStartValue(i) / GlobalVariables.ConversionRate(GlobalVariables.PortfolioCurrencies(i))
         Next i
@@ -2721,14 +2721,14 @@ Public Class WelcomeForm
         If TotalStartValues < 0.01 Then
             For i = 1 To GlobalVariables.NumPortfolios
                 PortfolioTotalContribution = GlobalVariables.PortfolioExContribution(i) + GlobalVariables.PortfolioShContribution(i) + GlobalVariables.PortfolioTaxContribution(i)
-                ExemptPortfolios(i) = GlobalVariables.PortfolioShContribution(i) / PortfolioTotalContribution
-                TaxablePortfolios(i) = GlobalVariables.PortfolioTaxContribution(i) / PortfolioTotalContribution
+                ShelteredShares(i) = GlobalVariables.PortfolioShContribution(i) / PortfolioTotalContribution
+                TaxableShares(i) = GlobalVariables.PortfolioTaxContribution(i) / PortfolioTotalContribution
             Next
         End If
 
         For j = 1 To GlobalVariables.NumYears
             ' For each year, find out what the cash flows are in that year
-            iYears = GlobalVariables.StartYear + j - 1 - GlobalVariables.BirthYear
+            Age = GlobalVariables.StartYear + j - 1 - GlobalVariables.BirthYear
 
             ' if the retirement year is equal to or greater than the year we are in, then take out the cash flows based
             ' on consumption choices, pensions, etc. The portfolios have already been set.
@@ -2742,7 +2742,7 @@ Public Class WelcomeForm
 
             ' Withdrawals begin in the year the retirement age is reached. Before that,
             ' WithdrawalAmount keeps the zeros it was declared with.
-            If iYears >= RetirementAge Then
+            If Age >= RetirementAge Then
                 For i = 1 To GlobalVariables.NumPortfolios
                     ' Each portfolio pays a share of the year's need in proportion to its current
                     ' value in common units, then converted back to its own currency. Two
@@ -2751,7 +2751,7 @@ Public Class WelcomeForm
                     WithdrawalAmount(i) = Max(0, (GlobalVariables.YearlyCashFlows(j) * (PortfolioStartValue(i) / ConversionRates(GlobalVariables.PortfolioCurrencies(i))) / TotalStartValues)) * ConversionRates(GlobalVariables.PortfolioCurrencies(i))
                     ' Withdrawals are grossed up for tax on the sheltered share. With a 20% rate
                     ' and a fully sheltered portfolio, 10,000 of need takes 12,000.
-                    WithdrawalAmount(i) = WithdrawalAmount(i) * (1 + GlobalVariables.RetiredTaxRate * ExemptPortfolios(i))
+                    WithdrawalAmount(i) = WithdrawalAmount(i) * (1 + GlobalVariables.RetiredTaxRate * ShelteredShares(i))
                 Next i
 
             End If
@@ -2766,31 +2766,31 @@ Public Class WelcomeForm
             For i = 1 To GlobalVariables.NumPortfolios
 
                 'Create the yield rate for the year based on either random number or number of trials.
-                CoeffofVariation = GlobalVariables.trialnumber / 100
+                YearReturn = GlobalVariables.trialnumber / 100
                 ' if the retirement year is equal to or greater than the year we are in, then use the conservative
                 ' returns for the retirement period. Otherwise, use the normally calculated ones.
 
-                If iYears >= RetirementAge Then
+                If Age >= RetirementAge Then
                     ' Returns are drawn from a normal distribution with the portfolio's mean and
                     ' deviation, both scaled by RetiredReturnFactor once retired. Before
                     ' retirement, a mean of 0.06, a deviation of 0.10 and a draw of -1.5 give
                     ' -0.09.
-                    CoeffofVariation = NormRand() * GlobalVariables.PortfolioStdDev(i) * GlobalVariables.RetiredReturnFactor + GlobalVariables.PortfolioAvgReturn(i) * GlobalVariables.RetiredReturnFactor
+                    YearReturn = NormRand() * GlobalVariables.PortfolioStdDev(i) * GlobalVariables.RetiredReturnFactor + GlobalVariables.PortfolioAvgReturn(i) * GlobalVariables.RetiredReturnFactor
                     'With the NormRand function, below: Approximately 68% of the returns are between -1 and +1, 95% between -2 and +2, and 99%+ between -3 and +3
                 Else
-                    CoeffofVariation = NormRand() * GlobalVariables.PortfolioStdDev(i) + GlobalVariables.PortfolioAvgReturn(i)
+                    YearReturn = NormRand() * GlobalVariables.PortfolioStdDev(i) + GlobalVariables.PortfolioAvgReturn(i)
 
                 End If
 
                 ' Take off taxes before inflation - the original model implicitely assumed untaxed growth.
                 ' Assumption: If unrealized gains, we take the taxes out when we take distributions.
 
-                If CoeffofVariation > 0 Then CoeffofVariation = CoeffofVariation * (1 - GlobalVariables.RetiredTaxRate * TaxablePortfolios(i))
+                If YearReturn > 0 Then YearReturn = YearReturn * (1 - GlobalVariables.RetiredTaxRate * TaxableShares(i))
 
                 'Adjust portfolio final years value
                 'Subtract yearly draw, adding in contributions during the year
 
-                PortfolioStartValue(i) = PortfolioStartValue(i) * (1 + CoeffofVariation - GlobalVariables.InflationRate) - WithdrawalAmount(i) + GlobalVariables.YearlyContributions(i, j)
+                PortfolioStartValue(i) = PortfolioStartValue(i) * (1 + YearReturn - GlobalVariables.InflationRate) - WithdrawalAmount(i) + GlobalVariables.YearlyContributions(i, j)
                 ' The running total is rebuilt from the updated balances, so next year's
                 ' withdrawal split follows current values rather than the starting ones.
                 TotalStartValues = TotalStartValues + PortfolioStartValue(i) / ConversionRates(GlobalVariables.PortfolioCurrencies(i))
