@@ -1661,10 +1661,10 @@ Public Class WelcomeForm
             GlobalVariables.ExecutionTime = (GlobalVariables.ExecutionTime * Adjustment) / 60
             If GlobalVariables.ExecutionTime > 1 Then
                 If GlobalVariables.ExecutionTime < 60 Then
-                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " minutes." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " minutes." & vbCrLf & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
                 Else
                     GlobalVariables.ExecutionTime = GlobalVariables.ExecutionTime / 60
-                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " hours." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    Response = MsgBox("Expected execution time is about " & Format(GlobalVariables.ExecutionTime, "0.0") & " hours." & vbCrLf & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
                 End If
                 If Response = vbNo Then
                     ProgressForm.Hide()
@@ -1716,7 +1716,7 @@ Public Class WelcomeForm
                 End With
 
                 If GlobalVariables.GintTotalOpts > GlobalVariables.GintHugeOpts Then
-                    Response = MsgBox("Execution time is likely to be long." & Chr(13) & Chr(10) & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
+                    Response = MsgBox("Execution time is likely to be long." & vbCrLf & "Do you wish to continue?", MsgBoxStyle.YesNo, "Escape Hatch")
                     If Response = vbNo Then
                         ' One billion stops the Do While at every recursion level. It is also
                         ' above the 500 million ceiling in CountOptCaller, so the run is refused
